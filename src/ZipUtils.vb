@@ -1,0 +1,26 @@
+Imports System
+Imports ICSharpCode.SharpZipLib.Core
+Imports ICSharpCode.SharpZipLib.Zip
+
+
+Module ZipUtils
+    Public Sub Unzip(ByVal SourceFile As String, ByVal OutOutFile As String)
+        Dim fz As FastZip
+        Dim myArray() As String
+        fz = New FastZip
+        myArray = Split(OutOutFile, "\")
+        Dim fname As String = myArray(UBound(myArray))
+        Dim sspath As String = Replace(OutOutFile, fname, "")
+        fz.ExtractZip(SourceFile, sspath, fname)
+    End Sub
+
+    Public Sub FastZip(ByVal SourceFile As String, ByVal OutputFile As String)
+        Dim fz As FastZip
+        Dim myArray() As String
+        fz = New FastZip
+        myArray = Split(SourceFile, "\")
+        Dim fname As String = myArray(UBound(myArray))
+        Dim sspath As String = Replace(SourceFile, fname, "")
+        fz.CreateZip(OutputFile, sspath, False, fname)
+    End Sub
+End Module
