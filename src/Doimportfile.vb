@@ -52,12 +52,10 @@ Module DoImportFile
             Dim buffer As String = SR.ReadToEnd
             SR.Close()
 
-            Dim RecList() As String = buffer.Split(Settings.LineSeperator)
+            Dim RecList() As String = buffer.Split(Settings.LineSeperator.ToCharArray())
 
             Try
-                ' The piece after the last line separator is never read. A file must therefore end
-                ' with a separator for its last record to be imported.
-                For i As Integer = 0 To UBound(RecList) - 1
+                For i As Integer = 0 To UBound(RecList)
                     If worker.CancellationPending Then
                         e.Cancel = True
                         Exit Sub

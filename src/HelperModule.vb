@@ -36,7 +36,7 @@ Module HelperModule
         SmartNewsletter.MyProfile = Nothing
         SmartNewsletter.MyProfile = New Profile()
         Try
-            Dim PathArray() As String = Split(SmartNewsletter.FilePAth, "\")
+            Dim PathArray() As String = Split(Replace(SmartNewsletter.FilePAth, "/", "\"), "\")
             TempFilePath = Application.StartupPath & "\temp\" & PathArray(UBound(PathArray))
             If Not System.IO.Directory.Exists(Application.StartupPath & "\temp") Then
                 System.IO.Directory.CreateDirectory(Application.StartupPath & "\temp")

@@ -57,7 +57,7 @@ Module NewsletterSender
 
                 Dim ic As integer = 0
                 for ic = 0 To MyMailSettings.Recivers.Count - 1
-                if ic > 100 Then
+                if ic >= 100 Then
                     Try
                         MyMailSettings.Recivers.RemoveAt(100)
                     Catch ex As Exception
@@ -302,7 +302,7 @@ Module NewsletterSender
                             If Len(MyMail.Bcc) > 0 Then
                                 ' This removes the trailing "; " left by the last address
                                 ' appended.
-                                MyMail.Bcc = Left(MyMail.Bcc, Len(MyMail.Bcc) - 2)
+                                MyMail.Bcc = Strings.Left(MyMail.Bcc, Len(MyMail.Bcc) - 2)
                             End If
 
 
@@ -619,7 +619,7 @@ Module NewsletterSender
                         MyBody = Replace(MyBody, RefToImages(i), "cid:" & myMailattachment.ContentID)
                         MyAttachmentCollection.Add(myMailattachment)
 
-                    ElseIf LCase(Left(RefToImages(i), Len("http://"))) = "http://" Then
+                    ElseIf LCase(Strings.Left(RefToImages(i), Len("http://"))) = "http://" Then
 
                         Dim ArrWeb As String() = Split(RefToImages(i), "/")
                         Dim ArrDot As String() = Split(RefToImages(i), ".")

@@ -29,7 +29,7 @@ Module SaveFile
     End Sub
     Public Sub OnWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
         Try
-            Dim PathArray() As String = Split(SmartNewsletter.FilePAth, "\")
+            Dim PathArray() As String = Split(Replace(SmartNewsletter.FilePAth, "/", "\"), "\")
             Dim TempFilePath As String = Application.StartupPath & "\temp\" & PathArray(UBound(PathArray))
             If Not System.IO.Directory.Exists(Application.StartupPath & "\temp") Then
                 System.IO.Directory.CreateDirectory(Application.StartupPath & "\temp")

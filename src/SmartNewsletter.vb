@@ -144,7 +144,7 @@ Partial Public Class SmartNewsletter
         LoadText()
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Any exception stops the remaining setup steps and is discarded.
         Try
             GroupBox1.Visible = True

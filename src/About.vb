@@ -1,0 +1,26 @@
+''' <summary>
+''' Shows the program's name, version and copyright (or description) from the assembly.
+''' </summary>
+Public Class About
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        Me.Close()
+    End Sub
+
+    Private Sub About_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
+        OK_Button.Text = SmartNewsletter.myManager.GetString("ButtonOK")
+        Me.Text = SmartNewsletter.myManager.GetString("Menu3_3")
+
+        If Len(My.Application.Info.ProductName) > 0 Then
+            Label1.Text = My.Application.Info.ProductName
+        Else
+            Label1.Text = My.Application.Info.Title
+        End If
+        Label2.Text = "Version " & My.Application.Info.Version.ToString()
+        If Len(My.Application.Info.Copyright) > 0 Then
+            Label3.Text = My.Application.Info.Copyright
+        Else
+            Label3.Text = My.Application.Info.Description
+        End If
+    End Sub
+End Class

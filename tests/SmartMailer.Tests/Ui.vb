@@ -1,0 +1,102 @@
+Imports System.Collections.Concurrent
+Imports System.Runtime.ExceptionServices
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Test helper: runs all window work on one thread, pumps its messages, and answers the modal
+''' dialogs and message boxes that the program opens while a test drives it.
+''' </summary>
+Public Module Ui
+    Private ReadOnly Work As New BlockingCollection(Of Action)
+    Private Worker As Thread
+    Private Ticker As System.Windows.Forms.Timer
+    Private ReadOnly Answers As New List(Of Func(Of Form, Boolean))
+    ''' <summary>The text of every message box shown, in order.</summary>
+    Public ReadOnly Messages As New List(Of String)
+
+    ''' <summary>Runs body on the window thread and rethrows what it throws.</summary>
+    Public Sub Run(ByVal body As Action)
+        SyncLock Work
+            If Worker Is Nothing Then
+                Worker = New Thread(Sub()
+                                        For Each a In Work.GetConsumingEnumerable()
+                                            a()
+                                        Next
+                                    End Sub)
+                Worker.IsBackground = True
+                Worker.SetApartmentState(ApartmentState.STA)
+                Worker.Start()
+            End If
+        End SyncLock
+        Dim failure As ExceptionDispatchInfo = Nothing
+        Using done As New ManualResetEventSlim()
+            Work.Add(Sub()
+                         Try
+                             If Ticker Is Nothing Then
+                                 Ticker = New System.Windows.Forms.Timer With {.Interval = 50}
+                                 AddHandler Ticker.Tick, AddressOf Tick
+                                 Ticker.Start()
+                             End If
+                             body()
+                         Catch ex As Exception
+                             failure = ExceptionDispatchInfo.Capture(ex)
+                         Finally
+                             Answers.Clear()
+                             done.Set()
+                         End Try
+                     End Sub)
+            If Not done.Wait(180000) Then Throw New TimeoutException("window thread hung")
+        End Using
+        If failure IsNot Nothing Then failure.Throw()
+    End Sub
+
+    ''' <summary>Answers the next shown form of type T once handler returns True for it.</summary>
+    Public Sub Answer(Of T As Form)(ByVal handler As Func(Of T, Boolean))
+        Answers.Add(Function(f) TypeOf f Is T AndAlso handler(DirectCast(f, T)))
+    End Sub
+
+    ''' <summary>Pumps messages until the condition holds; False after the timeout.</summary>
+    Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal timeoutMs As Integer = 30000) As Boolean
+        Dim clock = Stopwatch.StartNew()
+        While Not condition()
+            If clock.ElapsedMilliseconds > timeoutMs Then Return False
+            Application.DoEvents()
+            Thread.Sleep(10)
+        End While
+        Return True
+    End Function
+
+    ''' <summary>The main window as the program opens it, its trial dialog answered with OK.</summary>
+    Public Function MainWindow() As SmartNewsletter
+        Dim f = SmartMailer.My.MyProject.Forms.SmartNewsletter
+        If Not f.Visible Then
+            Answer(Of TrialVersion)(Function(t)
+                                        t.OK_Button.PerformClick()
+                                        Return True
+                                    End Function)
+            f.Show()
+            Application.DoEvents()
+        End If
+        Return f
+    End Function
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not f.Visible Then Continue For
+            Dim handled = False
+            For Each a In Answers.ToList()
+                If a(f) Then
+                    Answers.Remove(a)
+                    handled = True
+                    Exit For
+                End If
+            Next
+            If Not handled AndAlso f.GetType().Name = "MessageBoxForm" Then
+                Messages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                f.Controls.OfType(Of Button)().First().PerformClick()
+            End If
+        Next
+    End Sub
+End Module
