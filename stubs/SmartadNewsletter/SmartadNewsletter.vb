@@ -191,7 +191,7 @@ Public Class EMail
         Dim message As New MimeMessage
         message.Body = builder.ToMessageBody()
         message.Headers.Add("X-Priority", {"5", "3", "1"}(Priority))
-        message.Importance = {MessageImportance.Low, MessageImportance.Normal, MessageImportance.High}(Priority)
+        message.Headers.Add("Importance", {"low", "normal", "high"}(Priority))
         If IsBulk Then message.Headers.Add("Precedence", "bulk")
         message.Prepare(EncodingConstraint.SevenBit)
         Encoded = message

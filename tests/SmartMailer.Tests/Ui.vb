@@ -12,7 +12,11 @@ Public Module Ui
     Private ReadOnly Work As New BlockingCollection(Of Action)
     Private Worker As Thread
     Private Ticker As System.Windows.Forms.Timer
+    Private Marshal As Control
+    Private Scheduled As Boolean
+    ''' <summary>Pending answers; one that is running is skipped by the ticks of its nested dialogs.</summary>
     Private ReadOnly Answers As New List(Of Func(Of Form, Boolean))
+    Private ReadOnly Busy As New HashSet(Of Func(Of Form, Boolean))
     ''' <summary>The text of every message box shown, in order.</summary>
     Public ReadOnly Messages As New List(Of String)
 
@@ -35,6 +39,8 @@ Public Module Ui
             Work.Add(Sub()
                          Try
                              If Ticker Is Nothing Then
+                                 Marshal = New Control()
+                                 Marshal.CreateControl()
                                  Ticker = New System.Windows.Forms.Timer With {.Interval = 50}
                                  AddHandler Ticker.Tick, AddressOf Tick
                                  Ticker.Start()
@@ -82,14 +88,41 @@ Public Module Ui
         Return f
     End Function
 
+    ''' <summary>Types path into the next open or save file dialog and presses its button.</summary>
+    Public Sub AnswerFileDialog(ByVal path As String)
+        Answer(Of Form)(Function(f)
+                            If f.GetType().FullName <> "System.Windows.Forms.CommonDialog+DialogForm" Then Return False
+                            f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                            f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+                            Return True
+                        End Function)
+    End Sub
+
+    ''' <summary>
+    ''' Mono runs no Tick while one is running, so the answers run from the message loop: a dialog
+    ''' they open is then still answered by the next ticks.
+    ''' </summary>
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        If Scheduled Then Return
+        Scheduled = True
+        Marshal.BeginInvoke(New Action(AddressOf AnswerOpenForms))
+    End Sub
+
+    Private Sub AnswerOpenForms()
+        Scheduled = False
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not f.Visible Then Continue For
             Dim handled = False
             For Each a In Answers.ToList()
-                If a(f) Then
+                If Busy.Contains(a) Then Continue For
+                Busy.Add(a)
+                Try
+                    handled = a(f)
+                Finally
+                    Busy.Remove(a)
+                End Try
+                If handled Then
                     Answers.Remove(a)
-                    handled = True
                     Exit For
                 End If
             Next
