@@ -18,6 +18,26 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub CancelOnTheTrialDialogEndsTheStart()
+        Ui.Run(Sub()
+                   Dim f = Ui.MainWindow()
+                   f.Close()
+                   f = SmartMailer.My.MyProject.Forms.SmartNewsletter
+                   Dim asked = False
+                   Ui.Answer(Of TrialVersion)(Function(t)
+                                                  asked = True
+                                                  t.Cancel_Button.PerformClick()
+                                                  Return True
+                                              End Function)
+                   f.Show()
+                   Assert.True(Ui.WaitFor(Function() f.IsDisposed, 5000))
+                   Assert.True(asked)
+                   ' Mono closes the next window shown after Application.Exit; the one after that stays.
+                   Assert.True(Ui.WaitFor(Function() Ui.MainWindow().Visible, 10000))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ListViewSwitchesThePanels()
         Ui.Run(Sub()
                    Dim f = Ui.MainWindow()
