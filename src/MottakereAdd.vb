@@ -9,6 +9,7 @@ Public Class MottakereAdd
             SmartNewsletter.MyProfile.Recivers.Add(New Person(TextBox1.Text, TextBox2.Text, TextBox3.Text))
             SmartNewsletter.DataGridView1.DataSource = Nothing
             SmartNewsletter.DataGridView1.DataSource = SmartNewsletter.MyProfile.Recivers
+            SmartNewsletter.DataGridView1.Enabled = True
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         Else
