@@ -613,6 +613,10 @@ Partial Public Class SmartNewsletter
     Private Sub DataGridView1_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.DataSourceChanged
         ' The count is read from the grid's rows after rebinding. An unbound grid shows 0.
         Label11.Text = DataGridView1.Rows.Count.ToString
+        ' Mono binds a list that is no IBindingList read-only; the cells stay editable here.
+        For Each c As DataGridViewColumn In DataGridView1.Columns
+            c.ReadOnly = False
+        Next
     End Sub
 
     Private Sub DataGridView1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyUp
@@ -625,10 +629,11 @@ Partial Public Class SmartNewsletter
                     Dim RowAnt As Integer
 
                     ' Grid row N maps to MyProfile.Recivers(N) because the grid is bound directly
-                    ' to that list. The grid is not rebound until the loop ends.
-                    For RowAnt = 0 To DataGridView1.SelectedRows.Count - 1
+                    ' to that list. The grid is not rebound until the loop ends, so the rows are
+                    ' walked from the last up: a removal then shifts no row still to come.
+                    For RowAnt = DataGridView1.Rows.Count - 1 To 0 Step -1
                         'Remove this row from our recivers list
-                        MyProfile.Recivers.RemoveAt(DataGridView1.SelectedRows.Item(RowAnt).Index)
+                        If DataGridView1.Rows(RowAnt).Selected Then MyProfile.Recivers.RemoveAt(RowAnt)
                     Next
 
                     'Refresh view...
@@ -797,9 +802,9 @@ Partial Public Class SmartNewsletter
             Dim RowAnt As Integer
 
             ' Uses the same row-to-index mapping as the Delete key handler.
-            For RowAnt = 0 To DataGridView1.SelectedRows.Count - 1
+            For RowAnt = DataGridView1.Rows.Count - 1 To 0 Step -1
                 'Remove this row from our recivers list
-                MyProfile.Recivers.RemoveAt(DataGridView1.SelectedRows.Item(RowAnt).Index)
+                If DataGridView1.Rows(RowAnt).Selected Then MyProfile.Recivers.RemoveAt(RowAnt)
             Next
 
             'Refresh view...
