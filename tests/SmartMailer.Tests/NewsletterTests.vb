@@ -3,15 +3,13 @@
 ''' attachments.
 ''' </summary>
 Public Class NewsletterTests
-    ' The file dialogs open in this empty folder: Mono's file dialog hangs on Open while it still
-    ' makes thumbnails of images in the folder it shows.
+    ' The test's files.
     Private Shared ReadOnly Folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "t1news-" & Guid.NewGuid().ToString("N"))).FullName
 
     ''' <summary>A blank profile with the newsletter panel and the given tab shown.</summary>
     Private Shared Function Fresh(ByVal tab As Func(Of SmartNewsletter, TabPage)) As SmartNewsletter
         Dim f = Ui.MainWindow()
         f.NewProfileToolStripMenuItem.PerformClick()
-        f.workingDirectoy = Folder
         f.ListView1.Items(0).Selected = True
         f.TabControl1.SelectedTab = tab(f)
         Application.DoEvents()

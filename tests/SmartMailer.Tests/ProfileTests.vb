@@ -2,10 +2,9 @@
 ''' Profiles (File > New, Save, Open), Settings > Language, the Help menu and the full version start.
 ''' </summary>
 Public Class ProfileTests
-    ''' <summary>A new folder where the file dialogs open (Mono's hangs if answered while it makes thumbnails of images).</summary>
-    Private Shared Function Folder(ByVal f As SmartNewsletter) As String
-        f.workingDirectoy = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "t4prof-" & Guid.NewGuid().ToString("N"))).FullName
-        Return f.workingDirectoy
+    ''' <summary>A new folder for the test's files.</summary>
+    Private Shared Function Folder() As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "t4prof-" & Guid.NewGuid().ToString("N"))).FullName
     End Function
 
     ''' <summary>Clicks item, picks path in its file dialog and returns the Loading dialog's log.</summary>
@@ -41,7 +40,7 @@ Public Class ProfileTests
         Ui.Run(Sub()
                    Dim f = Ui.MainWindow()
                    f.NewProfileToolStripMenuItem.PerformClick()
-                   Dim dir = Folder(f)
+                   Dim dir = Folder()
                    Dim pro = Path.Combine(dir, "news.pro")
                    Dim att = Path.Combine(dir, "attached.txt")
                    File.WriteAllText(att, "attached")
@@ -94,7 +93,7 @@ Public Class ProfileTests
         Ui.Run(Sub()
                    Dim f = Ui.MainWindow()
                    f.TextBox2.Text = "stale"
-                   Dim pro = Path.Combine(Folder(f), "damaged.pro")
+                   Dim pro = Path.Combine(Folder(), "damaged.pro")
                    Dim junk(999) As Byte
                    Call New Random(4).NextBytes(junk)
                    File.WriteAllBytes(pro, junk)
@@ -172,9 +171,6 @@ Public Class ProfileTests
                    Assert.Equal({"The serial number is not valid."}, Ui.Messages)
                    Assert.False(StartupHelper.ReadAndCheckWinSettings())
                    Assert.InRange(clock.ElapsedMilliseconds, 0, 30000)
-                   ' Mono keeps the quit that Application.Exit posts until the next modal loop ends on it:
-                   ' a throwaway start takes it, so the next test finds a working window.
-                   Ui.MainWindow()
                    Assert.True(Ui.MainWindow().Visible)
                End Sub)
     End Sub

@@ -32,8 +32,6 @@ Public Class StartTests
                    f.Show()
                    Assert.True(Ui.WaitFor(Function() f.IsDisposed, 5000))
                    Assert.True(asked)
-                   ' Mono closes the next window shown after Application.Exit; the one after that stays.
-                   Assert.True(Ui.WaitFor(Function() Ui.MainWindow().Visible, 10000))
                End Sub)
     End Sub
 

@@ -19,6 +19,7 @@ Public Module Ui
     Private ReadOnly Busy As New HashSet(Of Func(Of Form, Boolean))
     ''' <summary>The text of every message box shown, in order.</summary>
     Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly EmptyFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "smartmailer-dialogs")).FullName
 
     ''' <summary>Runs body on the window thread and rethrows what it throws.</summary>
     Public Sub Run(ByVal body As Action)
@@ -74,22 +75,30 @@ Public Module Ui
         Return True
     End Function
 
-    ''' <summary>The main window as the program opens it, its trial dialog answered with OK.</summary>
+    ''' <summary>
+    ''' The main window as the program opens it, its trial dialog answered with OK. Mono closes the
+    ''' first window shown after Application.Exit, so a start that comes back closed is made again.
+    ''' </summary>
     Public Function MainWindow() As SmartNewsletter
-        Dim f = SmartMailer.My.MyProject.Forms.SmartNewsletter
-        If Not f.Visible Then
+        Dim f As SmartNewsletter = Nothing
+        For attempt = 1 To 3
+            f = SmartMailer.My.MyProject.Forms.SmartNewsletter
+            If f.Visible Then Exit For
             Answer(Of TrialVersion)(Function(t)
                                         t.OK_Button.PerformClick()
                                         Return True
                                     End Function)
             f.Show()
             Application.DoEvents()
-        End If
+        Next
         Return f
     End Function
 
     ''' <summary>Types path into the next open or save file dialog and presses its button.</summary>
+    ''' Mono's file dialog hangs on Open while it still makes thumbnails of images in the folder
+    ''' it shows, so the main window's dialogs open in an empty folder.
     Public Sub AnswerFileDialog(ByVal path As String)
+        SmartMailer.My.MyProject.Forms.SmartNewsletter.workingDirectoy = EmptyFolder
         Answer(Of Form)(Function(f)
                             If f.GetType().FullName <> "System.Windows.Forms.CommonDialog+DialogForm" Then Return False
                             f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
