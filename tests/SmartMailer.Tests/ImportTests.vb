@@ -13,19 +13,6 @@ Public Class ImportTests
         Return f
     End Function
 
-    ''' <summary>Runs start, answers the Loading dialog once its job is done and returns its log.</summary>
-    Private Shared Function Import(ByVal start As Action) As String
-        Dim log As String = Nothing
-        Ui.Answer(Of Loading)(Function(l)
-                                  If Not l.OK_Button.Enabled Then Return False
-                                  log = l.TextBox1.Text
-                                  l.OK_Button.PerformClick()
-                                  Return True
-                              End Function)
-        start()
-        Return log
-    End Function
-
     ''' <summary>Starts an import module on the Loading dialog as the main window does.</summary>
     Private Shared Sub RunModule(ByVal f As SmartNewsletter, ByVal main As Action)
         f.LoadingScreen = New Loading
@@ -101,7 +88,7 @@ Public Class ImportTests
                                                 d.OK_Button.PerformClick()
                                                 Return True
                                             End Function)
-                   Dim log = Import(AddressOf f.Button4.PerformClick)
+                   Dim log = Ui.LoadingLog(AddressOf f.Button4.PerformClick)
                    File.Delete(path)
                    Assert.Equal("Lastname,Email,Firstname", order)
                    Assert.Contains("3 recipients added of 4 read.", log)
@@ -132,7 +119,7 @@ Public Class ImportTests
                                                 File.Delete(path)
                                                 Return True
                                             End Function)
-                   Dim log = Import(AddressOf f.Button4.PerformClick)
+                   Dim log = Ui.LoadingLog(AddressOf f.Button4.PerformClick)
                    Assert.True(stayed)
                    Assert.Equal({"The file does not exist.", "The field list must hold the Email field."}, Ui.Messages)
                    Assert.Contains("The import failed.", log)
@@ -150,14 +137,14 @@ Public Class ImportTests
                                                  offered = MapColumns(d, "127.0.0.1", "smartmailer", "smartmailer")
                                                  Return True
                                              End Function)
-                   Dim log = Import(AddressOf f.Button6.PerformClick)
+                   Dim log = Ui.LoadingLog(AddressOf f.Button6.PerformClick)
                    Assert.Equal(Refusals, Ui.Messages)
                    Assert.Equal("Firstname,Lastname,Email / Firstname,Lastname / Lastname / SELECT email, firstname, lastname FROM recipients WHERE active = 1", offered)
                    Assert.Contains("3 recipients added of 4 read.", log)
                    Assert.Equal("Alice Andersen alice@example.com|Bob Berg bob@example.com|Carol Christensen carol@example.org", People())
                    Assert.Equal("3", f.Label11.Text)
 
-                   log = Import(Sub() RunModule(f, Sub()
+                   log = Ui.LoadingLog(Sub() RunModule(f, Sub()
                                                        DoMySQL.DBSettingsGo = Settings("127.0.0.1", "smartmailer", "wrong", "recipients")
                                                        DoMySQL.Main()
                                                    End Sub))
@@ -176,14 +163,14 @@ Public Class ImportTests
                                                  offered = MapColumns(d, "127.0.0.1,14330", "sa", "secret")
                                                  Return True
                                              End Function)
-                   Dim log = Import(AddressOf f.Button5.PerformClick)
+                   Dim log = Ui.LoadingLog(AddressOf f.Button5.PerformClick)
                    Assert.Equal(Refusals, Ui.Messages)
                    Assert.EndsWith("SELECT email, firstname, lastname FROM recipients WHERE active = 1", offered)
                    Assert.Contains("3 recipients added of 4 read.", log)
                    Assert.Equal("Ola Nordmann ola.nordmann@example.com|Kari Hansen kari.hansen@example.org|Per  per@example.net", People())
                    Assert.Equal("3", f.Label11.Text)
 
-                   log = Import(Sub() RunModule(f, Sub()
+                   log = Ui.LoadingLog(Sub() RunModule(f, Sub()
                                                        DoMSSQL.DBSettings = Settings("127.0.0.1,14330", "sa", "secret", "missing_table")
                                                        DoMSSQL.Main()
                                                    End Sub))

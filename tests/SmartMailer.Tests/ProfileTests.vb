@@ -9,16 +9,8 @@ Public Class ProfileTests
 
     ''' <summary>Clicks item, picks path in its file dialog and returns the Loading dialog's log.</summary>
     Private Shared Function RunLoading(ByVal item As ToolStripMenuItem, ByVal path As String) As String
-        Dim log As String = Nothing
         Ui.AnswerFileDialog(path)
-        Ui.Answer(Of Loading)(Function(d)
-                                  If Not d.OK_Button.Enabled Then Return False
-                                  log = d.TextBox1.Text
-                                  d.OK_Button.PerformClick()
-                                  Return True
-                              End Function)
-        item.PerformClick()
-        Return log
+        Return Ui.LoadingLog(AddressOf item.PerformClick)
     End Function
 
     ''' <summary>The profile and the controls that show it.</summary>

@@ -64,6 +64,19 @@ Public Module Ui
         Answers.Add(Function(f) TypeOf f Is T AndAlso handler(DirectCast(f, T)))
     End Sub
 
+    ''' <summary>Runs start and returns the log of the Loading dialog it opens, answered once its job is done.</summary>
+    Public Function LoadingLog(ByVal start As Action) As String
+        Dim log As String = Nothing
+        Answer(Of Loading)(Function(l)
+                               If Not l.OK_Button.Enabled Then Return False
+                               log = l.TextBox1.Text
+                               l.OK_Button.PerformClick()
+                               Return True
+                           End Function)
+        start()
+        Return log
+    End Function
+
     ''' <summary>Pumps messages until the condition holds; False after the timeout.</summary>
     Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal timeoutMs As Integer = 30000) As Boolean
         Dim clock = Stopwatch.StartNew()
