@@ -1,5 +1,5 @@
 ''' <summary>
-''' Shows the program's name, version and copyright (or description) from the assembly.
+''' Shows the program's name, version and copyright from the assembly.
 ''' </summary>
 Public Class About
 
@@ -11,16 +11,8 @@ Public Class About
         OK_Button.Text = SmartNewsletter.myManager.GetString("ButtonOK")
         Me.Text = SmartNewsletter.myManager.GetString("Menu3_3")
 
-        If Len(My.Application.Info.ProductName) > 0 Then
-            Label1.Text = My.Application.Info.ProductName
-        Else
-            Label1.Text = My.Application.Info.Title
-        End If
+        Label1.Text = My.Application.Info.ProductName
         Label2.Text = "Version " & My.Application.Info.Version.ToString()
-        If Len(My.Application.Info.Copyright) > 0 Then
-            Label3.Text = My.Application.Info.Copyright
-        Else
-            Label3.Text = My.Application.Info.Description
-        End If
+        Label3.Text = My.Application.Info.Copyright
     End Sub
 End Class
