@@ -18,7 +18,7 @@ Public Class NewsletterTests
 
     ''' <summary>The text box inside the main window's HTML editor.</summary>
     Private Shared Function EditorBox(ByVal f As SmartNewsletter) As TextBox
-        Return f.TabPage3.Controls.OfType(Of Microsoft.ConsultingServices.HtmlEditor.HtmlEditorControl)().First().Controls.OfType(Of TextBox)().First()
+        Return Ui.HtmlEditor(f).Controls.OfType(Of TextBox)().First()
     End Function
 
     ''' <summary>Opens the send panel, which copies the current body into the profile.</summary>

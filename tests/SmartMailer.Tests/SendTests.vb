@@ -24,16 +24,12 @@ Public Class SendTests
         f.RadioButton2.Checked = True
         Panel(f, 0)
         f.TextBox2.Text = "t3send " & Guid.NewGuid().ToString("N")
-        Editor(f).InnerHtml = body
+        Ui.HtmlEditor(f).InnerHtml = body
         For i = 1 To n
             SmartNewsletter.MyProfile.Recivers.Add(New Person("F" & i, "L" & i, "r" & i & "@example.org"))
         Next
         Panel(f, 3)
         Return f
-    End Function
-
-    Private Shared Function Editor(ByVal f As SmartNewsletter) As Microsoft.ConsultingServices.HtmlEditor.HtmlEditorControl
-        Return f.TabPage3.Controls.OfType(Of Microsoft.ConsultingServices.HtmlEditor.HtmlEditorControl)().First()
     End Function
 
     ''' <summary>
@@ -193,7 +189,7 @@ Public Class SendTests
                    refused("StartError1")
                    f.TextBox2.Text = "s"
                    refused("StartError2")
-                   Editor(f).InnerHtml = "b"
+                   Ui.HtmlEditor(f).InnerHtml = "b"
                    Panel(f, 3)
                    refused("StartError3")
                    SmartNewsletter.MyProfile.Recivers.Add(New Person("", "", "r@example.org"))

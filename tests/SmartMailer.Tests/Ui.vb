@@ -64,6 +64,11 @@ Public Module Ui
         Answers.Add(Function(f) TypeOf f Is T AndAlso handler(DirectCast(f, T)))
     End Sub
 
+    ''' <summary>The HTML editor on the main window's HTML tab.</summary>
+    Public Function HtmlEditor(ByVal f As SmartNewsletter) As Microsoft.ConsultingServices.HtmlEditor.HtmlEditorControl
+        Return f.TabPage3.Controls.OfType(Of Microsoft.ConsultingServices.HtmlEditor.HtmlEditorControl)().First()
+    End Function
+
     ''' <summary>Runs start and returns the log of the Loading dialog it opens, answered once its job is done.</summary>
     Public Function LoadingLog(ByVal start As Action) As String
         Dim log As String = Nothing
