@@ -613,6 +613,9 @@ Partial Public Class SmartNewsletter
     Private Sub DataGridView1_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.DataSourceChanged
         ' The count is read from the grid's rows after rebinding. An unbound grid shows 0.
         Label11.Text = DataGridView1.Rows.Count.ToString
+        ' Recivers sends no change notice, so the old binding's position can lie past the changed
+        ' list's end; unbinding gives the grid a fresh context for the next binding.
+        If DataGridView1.DataSource Is Nothing Then DataGridView1.BindingContext = New BindingContext
         ' Mono binds a list that is no IBindingList read-only; the cells stay editable here.
         For Each c As DataGridViewColumn In DataGridView1.Columns
             c.ReadOnly = False

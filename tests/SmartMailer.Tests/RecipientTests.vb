@@ -65,24 +65,40 @@ Public Class RecipientTests
                    Assert.Equal({"The e-mail address is not valid."}, Ui.Messages)
                    Assert.Equal("x@example.com b@example.com c@example.com d@example.com e@example.com", Emails())
 
-                   ' Button2 and the Delete key remove exactly the selected rows, in any selection order.
-                   g.ClearSelection()
-                   g.Rows(3).Selected = True
+                   ' Button2 and the Delete key remove exactly the selected rows, in any selection order;
+                   ' the last row is clicked as a user clicks it, so the grid's position is past the new end.
+                   g.CurrentCell = g.Rows(4).Cells(0)
                    g.Rows(1).Selected = True
                    f.Button2.PerformClick()
-                   Assert.Equal("x@example.com c@example.com e@example.com", Emails())
+                   Assert.Equal("x@example.com c@example.com d@example.com", Emails())
                    Assert.Equal("3", f.Label11.Text)
-                   g.ClearSelection()
-                   g.Rows(2).Selected = True
+                   g.CurrentCell = g.Rows(2).Cells(0)
                    g.Rows(0).Selected = True
                    GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Delete)})
                    Assert.Equal("c@example.com", Emails())
                    Assert.Equal("1", f.Label11.Text)
 
+                   ' Adding after a removal, and after Remove all with the last row clicked, shows the list as it is.
+                   Dim add = Sub(email As String)
+                                 f.Button1.PerformClick()
+                                 Dim d = Application.OpenForms.OfType(Of MottakereAdd)().Single()
+                                 d.TextBox3.Text = email
+                                 d.OK_Button.PerformClick()
+                                 Application.DoEvents()
+                             End Sub
+                   add("f@example.com")
+                   Assert.Equal("c@example.com f@example.com", Emails())
+                   Assert.Equal({"c@example.com", "f@example.com"}, g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+                   Assert.Equal("2", f.Label11.Text)
+
+                   g.CurrentCell = g.Rows(1).Cells(0)
                    f.Button8.PerformClick()
                    Assert.Equal(0, SmartNewsletter.MyProfile.Recivers.Count)
                    Assert.Equal(0, g.Rows.Count)
                    Assert.Equal("0", f.Label11.Text)
+                   add("g@example.com")
+                   Assert.Equal(1, g.Rows.Count)
+                   Assert.Equal("1", f.Label11.Text)
                End Sub)
     End Sub
 End Class
