@@ -91,8 +91,7 @@ Public Class DBSettings
         End Set
     End Property
     ''' <summary>
-    ''' Leave a name column out with an empty string, not Nothing, because the import loops call
-    ''' ToString on it for every row.
+    ''' A name column is left out with an empty string or Nothing.
     ''' </summary>
     Property FieldFirstname() As String
         Get

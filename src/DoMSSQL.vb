@@ -96,7 +96,7 @@ Module DoMSSQL
 
                                 LoadedPerson.Email = CStr(reader.Item(0))
 
-                                If Len(DBSettings.FieldFirstname.ToString) > 0 Then
+                                If Len(DBSettings.FieldFirstname) > 0 Then
                                     Try
                                         ' CStr throws on DBNull; the empty catch keeps the person
                                         ' and leaves the first name Nothing.
@@ -108,11 +108,11 @@ Module DoMSSQL
 
                                 End If
 
-                                If Len(DBSettings.FieldLastname.ToString) > 0 Then
+                                If Len(DBSettings.FieldLastname) > 0 Then
                                     Try
                                         ' The last name is at index 2 only when a first name
                                         ' column precedes it, otherwise at index 1.
-                                        If Len(DBSettings.FieldFirstname.ToString) > 0 Then
+                                        If Len(DBSettings.FieldFirstname) > 0 Then
                                             LoadedPerson.Lastname = CStr(reader.Item(2))
                                         Else
                                             LoadedPerson.Lastname = CStr(reader.Item(1))

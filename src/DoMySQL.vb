@@ -102,7 +102,7 @@ Module DoMySQL
 
                                 LoadedPerson.Email = CStr(myReader.GetValue(0))
 
-                                If Len(DBSettingsGo.FieldFirstname.ToString) > 0 Then
+                                If Len(DBSettingsGo.FieldFirstname) > 0 Then
                                     Try
                                         ' CStr throws on DBNull; the catch leaves the first name
                                         ' Nothing and keeps the person.
@@ -114,11 +114,11 @@ Module DoMySQL
 
                                 End If
 
-                                If Len(DBSettingsGo.FieldLastname.ToString) > 0 Then
+                                If Len(DBSettingsGo.FieldLastname) > 0 Then
                                     Try
                                         ' The last name shifts to index 1 when no first name
                                         ' column was selected.
-                                        If Len(DBSettingsGo.FieldFirstname.ToString) > 0 Then
+                                        If Len(DBSettingsGo.FieldFirstname) > 0 Then
                                             LoadedPerson.Lastname = CStr(myReader.GetValue(2))
                                         Else
                                             LoadedPerson.Lastname = CStr(myReader.GetValue(1))

@@ -31,10 +31,10 @@ Public Class ImportTests
 
     ''' <summary>
     ''' Fills an SQL import dialog, connects with a wrong password and then the right one, shows the
-    ''' columns, presses OK with nothing mapped, maps the columns through SelectType, adds the extra
-    ''' SQL through AdvancedSQL and presses OK. Returns what SelectType offered and the query preview.
+    ''' columns, presses OK with nothing mapped, maps the given columns through SelectType, adds the
+    ''' extra SQL through AdvancedSQL and presses OK. Returns what SelectType offered and the query preview.
     ''' </summary>
-    Private Shared Function MapColumns(ByVal d As Form, ByVal server As String, ByVal user As String, ByVal password As String) As String
+    Private Shared Function MapColumns(ByVal d As Form, ByVal server As String, ByVal user As String, ByVal password As String, ByVal mapping As String()) As String
         Dim c = Function(n As String) d.Controls.Find(n, True)(0)
         Dim click = Sub(n As String) DirectCast(c(n), Button).PerformClick()
         c("TextBox1").Text = server
@@ -48,7 +48,7 @@ Public Class ImportTests
         click("Button6")
         click("OK_Button")
         Dim offered As New List(Of String)
-        For Each m In {"email Email", "firstname Firstname", "lastname Lastname"}
+        For Each m In mapping
             DirectCast(c("ListBox1"), ListBox).SelectedItem = m.Split(" "c)(0)
             Ui.Answer(Of SelectType)(Function(s)
                                          offered.Add(String.Join(",", s.ListBox1.Items.Cast(Of String)()))
@@ -74,12 +74,13 @@ Public Class ImportTests
         Ui.Run(Sub()
                    Dim f = Panel()
                    Dim path = IO.Path.GetTempFileName()
-                   ' Last name, e-mail, first name; the last record has no line end.
-                   File.WriteAllText(path, "Nordmann,ola@example.com,Ola" & vbLf & "Hansen,kari@example.org,Kari" & vbLf &
-                                           "Address,not-an-address,Broken" & vbLf & "Persen,per@example.net,Per")
+                   ' Last name, e-mail, first name, split by "//"; the last record has no line end.
+                   File.WriteAllText(path, "Nordmann//ola@example.com//Ola" & vbLf & "Hansen//kari@example.org//Kari" & vbLf &
+                                           "Address//not-an-address//Broken" & vbLf & "Persen//per@example.net//Per")
                    Dim order As String = Nothing
                    Ui.Answer(Of ImportFile)(Function(d)
                                                 d.TextBox1.Text = path
+                                                d.ComboBox1.SelectedItem = "//"
                                                 d.ListBox1.SelectedIndex = 0
                                                 d.Button3.PerformClick()
                                                 d.ListBox1.SelectedIndex = 2
@@ -134,14 +135,14 @@ Public Class ImportTests
                    Dim f = Panel()
                    Dim offered As String = Nothing
                    Ui.Answer(Of ImportMySql)(Function(d)
-                                                 offered = MapColumns(d, "127.0.0.1", "smartmailer", "smartmailer")
+                                                 offered = MapColumns(d, "127.0.0.1", "smartmailer", "smartmailer", {"email Email"})
                                                  Return True
                                              End Function)
                    Dim log = Ui.LoadingLog(AddressOf f.Button6.PerformClick)
                    Assert.Equal(Refusals, Ui.Messages)
-                   Assert.Equal("Firstname,Lastname,Email / Firstname,Lastname / Lastname / SELECT email, firstname, lastname FROM recipients WHERE active = 1", offered)
+                   Assert.Equal("Firstname,Lastname,Email / SELECT email FROM recipients WHERE active = 1", offered)
                    Assert.Contains("3 recipients added of 4 read.", log)
-                   Assert.Equal("Alice Andersen alice@example.com|Bob Berg bob@example.com|Carol Christensen carol@example.org", People())
+                   Assert.Equal("  alice@example.com|  bob@example.com|  carol@example.org", People())
                    Assert.Equal("3", f.Label11.Text)
 
                    log = Ui.LoadingLog(Sub() RunModule(f, Sub()
@@ -160,14 +161,14 @@ Public Class ImportTests
                    Dim f = Panel()
                    Dim offered As String = Nothing
                    Ui.Answer(Of ImportMsSql)(Function(d)
-                                                 offered = MapColumns(d, "127.0.0.1,14330", "sa", "secret")
+                                                 offered = MapColumns(d, "127.0.0.1,14330", "sa", "secret", {"email Email", "firstname Firstname"})
                                                  Return True
                                              End Function)
                    Dim log = Ui.LoadingLog(AddressOf f.Button5.PerformClick)
                    Assert.Equal(Refusals, Ui.Messages)
-                   Assert.EndsWith("SELECT email, firstname, lastname FROM recipients WHERE active = 1", offered)
+                   Assert.EndsWith("SELECT email, firstname FROM recipients WHERE active = 1", offered)
                    Assert.Contains("3 recipients added of 4 read.", log)
-                   Assert.Equal("Ola Nordmann ola.nordmann@example.com|Kari Hansen kari.hansen@example.org|Per  per@example.net", People())
+                   Assert.Equal("Ola  ola.nordmann@example.com|Kari  kari.hansen@example.org|Per  per@example.net", People())
                    Assert.Equal("3", f.Label11.Text)
 
                    log = Ui.LoadingLog(Sub() RunModule(f, Sub()
