@@ -11,7 +11,7 @@ Module ZipUtils
         myArray = Split(OutOutFile, "\")
         Dim fname As String = myArray(UBound(myArray))
         Dim sspath As String = Replace(OutOutFile, fname, "")
-        fz.ExtractZip(SourceFile, sspath, fname)
+        fz.ExtractZip(SourceFile, sspath, System.Text.RegularExpressions.Regex.Escape(fname))
     End Sub
 
     Public Sub FastZip(ByVal SourceFile As String, ByVal OutputFile As String)
@@ -21,6 +21,6 @@ Module ZipUtils
         myArray = Split(SourceFile, "\")
         Dim fname As String = myArray(UBound(myArray))
         Dim sspath As String = Replace(SourceFile, fname, "")
-        fz.CreateZip(OutputFile, sspath, False, fname)
+        fz.CreateZip(OutputFile, sspath, False, System.Text.RegularExpressions.Regex.Escape(fname))
     End Sub
 End Module

@@ -33,7 +33,7 @@ Public Class ProfileTests
                    Dim f = Ui.MainWindow()
                    f.NewProfileToolStripMenuItem.PerformClick()
                    Dim dir = Folder()
-                   Dim pro = Path.Combine(dir, "news.pro")
+                   Dim pro = Path.Combine(dir, "news (2) [copy]+.pro")
                    Dim att = Path.Combine(dir, "attached.txt")
                    File.WriteAllText(att, "attached")
 
