@@ -316,6 +316,11 @@ Partial Public Class SmartNewsletter
             TabControl1.TabPages.Insert(0, TabPage3)
             htmlEditorControl.InnerHtml = MyProfile.Body
         End If
+        ' Mono shows no page for a tab removed or inserted above; selecting another tab and back
+        ' shows the selected one.
+        Dim shown As Integer = TabControl1.SelectedIndex
+        TabControl1.SelectedIndex = (shown + 1) Mod TabControl1.TabCount
+        TabControl1.SelectedIndex = shown
     End Sub
 
     Private Sub ToolStripButton33_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton33.Click

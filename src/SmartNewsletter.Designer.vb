@@ -1092,6 +1092,7 @@ Partial Class SmartNewsletter
         '
         'TextBox1
         '
+        Me.TextBox1.AcceptsReturn = True
         Me.TextBox1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TextBox1.Location = New System.Drawing.Point(3, 28)
         Me.TextBox1.Multiline = True
@@ -1233,8 +1234,10 @@ Partial Class SmartNewsletter
         '
         'ToolStripStatusLabel2
         '
+        Me.ToolStripStatusLabel2.AutoSize = False
         Me.ToolStripStatusLabel2.Name = "ToolStripStatusLabel2"
         Me.ToolStripStatusLabel2.Size = New System.Drawing.Size(0, 17)
+        Me.ToolStripStatusLabel2.Spring = True
         '
         'MenuStrip1
         '

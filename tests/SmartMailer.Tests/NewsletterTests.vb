@@ -77,6 +77,8 @@ Public Class NewsletterTests
                    f.CheckBox5.Checked = True
                    Assert.True(SmartNewsletter.MyProfile.DisableHTMLEditor)
                    Assert.DoesNotContain(f.TabPage3, f.TabControl1.TabPages.Cast(Of TabPage)())
+                   Assert.Same(f.TabPage1, f.TabControl1.SelectedTab)
+                   Assert.True(f.TabPage1.Visible)
                    Assert.Equal("<p>from html</p>", f.TextBox1.Text)
                    f.TextBox1.Text = "Plain body"
                    OpenSendPanel(f)
@@ -84,6 +86,8 @@ Public Class NewsletterTests
                    f.ListView1.Items(0).Selected = True
                    f.CheckBox5.Checked = False
                    Assert.Same(f.TabPage3, f.TabControl1.TabPages(0))
+                   Assert.Same(f.TabPage3, f.TabControl1.SelectedTab)
+                   Assert.Equal({True, False}, {f.TabPage3.Visible, f.TabPage1.Visible})
                    Assert.Equal(3, f.TabControl1.TabPages.Count)
                    Assert.Equal("Plain body", EditorBox(f).Text)
                End Sub)

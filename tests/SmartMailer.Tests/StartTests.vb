@@ -56,6 +56,10 @@ Public Class StartTests
                    Dim f = Ui.MainWindow()
                    f.ToolStripStatusLabel1.Text = ""
                    Assert.True(Ui.WaitFor(Function() f.ToolStripStatusLabel1.Text.StartsWith(DateTime.Now.ToShortDateString() & " - "), 3000))
+                   ' "Trial version" is shown beside the clock, inside the strip.
+                   Dim trial = f.ToolStripStatusLabel2
+                   Assert.True(Ui.WaitFor(Function() trial.Height > 0 AndAlso trial.Bounds.Left >= f.ToolStripStatusLabel1.Bounds.Right AndAlso
+                                                     trial.Bounds.Right <= f.StatusStrip1.DisplayRectangle.Right, 3000), trial.Bounds.ToString())
                End Sub)
     End Sub
 End Class
