@@ -720,7 +720,7 @@ Module NewsletterSender
                 ' exceeds 900.
                 If (Len(BodyText) > 900) Then
                     Dim ReturnBodyText As String = ""
-                    Dim arr() As String = BodyText.Split(vbCrLf)
+                    Dim arr() As String = BodyText.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.None)
                     For i As Integer = 0 To UBound(arr) - 1
                         If (Len(arr(i)) > 900) Then
                             Dim currentLine As Object = arr(i)

@@ -154,9 +154,12 @@ Public Class SendTests
     End Sub
 
     <Fact>
-    Public Sub TestMailGoesOnlyToTheTypedAddress()
+    Public Sub TestMailGoesOnlyToTheTypedAddressWithItsLinesWhole()
         Ui.Run(Sub()
-                   Dim f = Ready("<p>Hi</p>", 2)
+                   ' Over 900 characters in short lines that end in a line feed, as the editor
+                   ' gives them under Mono: no line may be cut.
+                   Dim lines = Enumerable.Range(10, 20).Select(Function(i) "<p>Line " & i & " <a href=""http://example.com/page" & i & ".html"">link</a></p>").ToArray()
+                   Dim f = Ready(String.Join(vbLf, lines), 2)
                    f.CheckBox1.Checked = True
                    Ui.Answer(Of EnterEmail)(Function(d)
                                                 d.TextBox1.Text = "tester.example.net"
@@ -171,6 +174,7 @@ Public Class SendTests
                    Dim m = Received().Single()
                    Assert.Equal("tester@example.net", m.To.Mailboxes.Single().Address)
                    Assert.Equal({"tester@example.net"}, RcptTo(m))
+                   Assert.All(lines, Sub(l) Assert.Contains(l, m.HtmlBody))
                    Assert.Equal({"r1@example.org", "r2@example.org"}, SmartNewsletter.MyProfile.Recivers.Cast(Of Person)().Select(Function(r) r.Email))
                End Sub)
     End Sub
