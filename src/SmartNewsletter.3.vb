@@ -31,6 +31,9 @@ Partial Public Class SmartNewsletter
             ' The language is applied and saved only when the dialog returns OK. Cancelling leaves
             ' both the current language and the stored one unchanged.
             SetLanguage()
+            ' LoadText has emptied the priority list; only the priority is shown again, as
+            ' DisplayProfile would also put the profile's older body back into the editor.
+            ComboBox1.SelectedIndex = MyProfile.Priority
             Call StartupHelper.WriteLanguage(SelectedLanguageUse)
         End If
     End Sub

@@ -104,6 +104,7 @@ Public Class ProfileTests
                    Dim f = Ui.MainWindow()
                    Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\SmartNewsletter").DeleteValue("Language", False)
                    f.FilToolStripMenuItem.Text = ""
+                   f.ComboBox1.SelectedIndex = 2
                    SmartNewsletter.SelectedLanguageUse = "none"
                    Dim listed As String() = Nothing
                    Ui.Answer(Of SelectLanguage)(Function(d)
@@ -116,6 +117,9 @@ Public Class ProfileTests
                    Assert.Equal({"English"}, listed)
                    Assert.Equal("English", SmartNewsletter.SelectedLanguageUse)
                    Assert.Equal("File", f.FilToolStripMenuItem.Text)
+                   ' The priority list is filled again in the language and still shows the profile's priority.
+                   Assert.Equal(f.ComboBox1.Items(2), f.ComboBox1.SelectedItem)
+                   Assert.Equal(Profile.EmailPriority.High, SmartNewsletter.MyProfile.Priority)
                    Assert.Equal("English", Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\SmartNewsletter").GetValue("Language"))
                    Assert.Equal("English", StartupHelper.GetLanguage())
                End Sub)
