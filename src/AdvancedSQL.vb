@@ -42,10 +42,9 @@ Public Class AdvancedSQL
         ' The trailing space lets the extra SQL follow the table name without a separator.
         QueryString = QueryString + " FROM " + getSettings.Table & " "
         If Len(getSettings.ExtraSQL) > 0 Then
-            QueryString += getSettings.ExtraSQL
             TextBox1.Text = getSettings.ExtraSQL
         End If
-        TextBox2.Text = QueryString
+        TextBox2.Text = QueryString + TextBox1.Text
     End Sub
 
     Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged

@@ -144,6 +144,10 @@ Module DoMSSQL
             Catch ex As Exception
                 ErrorLoadingFile = True
                 ErrorMsg = "Errorcode: 002 "
+            Finally
+                ' Closing the connection also closes its reader, whether the loop finished, was
+                ' cancelled or threw.
+                conn.Close()
             End Try
 
         Catch ex As Exception
@@ -161,9 +165,8 @@ Module DoMSSQL
         Else
             SmartNewsletter.LoadingScreen.TextBox1.Text = SmartNewsletter.LoadingScreen.TextBox1.Text & Now() & " - " & Replace(Replace(SmartNewsletter.myManager.GetString("ImportFileReport"), "[X]", TotalAdded), "[Y]", TotalHits) & vbNewLine
         End If
-        ' A cancelled run, or one that added nobody, keeps the current recipients. A run that
-        ' failed after adding rows still replaces them with the partial list.
-        If Not e.Cancelled AndAlso TotalAdded > 0 Then
+        ' A cancelled or failed run, or one that added nobody, keeps the current recipients.
+        If Not e.Cancelled AndAlso Not ErrorLoadingFile AndAlso TotalAdded > 0 Then
 
             SmartNewsletter.MyProfile.Recivers = ImportedList
 

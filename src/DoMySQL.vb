@@ -93,10 +93,9 @@ Module DoMySQL
                             Exit Do
                         Else
                             TotalHits += 1
-                            ' There is no DBNull check here. A null email makes CStr throw
-                            ' InvalidCastException, which is not a MySqlException, so it passes
-                            ' both inner catches and ends the import with code 001.
-                            If CheckEmail(CStr(myReader.GetValue(0))) Then
+                            ' AndAlso keeps CStr from running on a null email, so such rows are
+                            ' skipped without an error code.
+                            If Not IsDBNull(myReader.GetValue(0)) AndAlso CheckEmail(CStr(myReader.GetValue(0))) Then
 
                                 Dim LoadedPerson As New Person
 
@@ -145,9 +144,10 @@ Module DoMySQL
 
                 Finally
 
-                    ' Runs whether the loop finished, was cancelled or threw, so the reader is
-                    ' closed before any outer catch.
+                    ' Runs whether the loop finished, was cancelled or threw, so the reader and
+                    ' the connection are closed before any outer catch.
                     If Not myReader Is Nothing Then myReader.Close()
+                    myConnection.Close()
 
                 End Try
 
@@ -173,9 +173,8 @@ Module DoMySQL
         Else
             SmartNewsletter.LoadingScreen.TextBox1.Text = SmartNewsletter.LoadingScreen.TextBox1.Text & Now() & " - " & Replace(Replace(SmartNewsletter.myManager.GetString("ImportFileReport"), "[X]", TotalAdded), "[Y]", TotalHits) & vbNewLine
         End If
-        ' A failed run that added rows before the error still replaces the recipients. Only a
-        ' cancelled or empty run keeps the old list.
-        If Not e.Cancelled AndAlso TotalAdded > 0 Then
+        ' A cancelled, failed or empty run keeps the old list.
+        If Not e.Cancelled AndAlso Not ErrorLoadingFile AndAlso TotalAdded > 0 Then
 
             SmartNewsletter.MyProfile.Recivers = ImportedList
 

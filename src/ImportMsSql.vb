@@ -185,6 +185,7 @@ Public Class ImportMsSql
                 End If
 
             Catch exDBex As SqlClient.SqlException
+                sqlConn.Close()
                 MsgBox(myManager.GetString("SqlError5") & " " & exDBex.Message)
                 Exit Sub
             End Try
@@ -395,7 +396,7 @@ Public Class ImportMsSql
                 .Username = TextBox3.Text
                 .Password = TextBox4.Text
                 .Table = ComboBox1.Text
-                .DBType = DBSettings.DatabaseType.MySQL
+                .DBType = DBSettings.DatabaseType.MSSQL
                 .FieldEmail = strEmail
                 .FieldLastname = strLastname
                 .FieldFirstname = strFirstname

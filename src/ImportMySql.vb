@@ -176,6 +176,7 @@ Public Class ImportMySql
                 End If
 
             Catch exDBex As MySql.Data.MySqlClient.MySqlException
+                sqlConn.Close()
                 MsgBox(myManager.GetString("SqlError5") & " " & exDBex.Message)
                 Exit Sub
             End Try

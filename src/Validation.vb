@@ -8,7 +8,7 @@ Module Validation
         Dim myRegExp As String
         Dim myValidator As System.Text.RegularExpressions.Regex
 
-        myRegExp = "\w+([-+.']\w+)*@\w+([-.]\w+)*\.\w+([-.]\w+)*"
+        myRegExp = "^\w+([-+.']\w+)*@\w+([-.]\w+)*\.\w+([-.]\w+)*$"
 
         myValidator = New System.Text.RegularExpressions.Regex(myRegExp)
 

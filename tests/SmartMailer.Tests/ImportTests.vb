@@ -76,7 +76,7 @@ Public Class ImportTests
                    Dim path = IO.Path.GetTempFileName()
                    ' Last name, e-mail, first name, split by "//"; the last record has no line end.
                    File.WriteAllText(path, "Nordmann//ola@example.com//Ola" & vbLf & "Hansen//kari@example.org//Kari" & vbLf &
-                                           "Address//not-an-address//Broken" & vbLf & "Persen//per@example.net//Per")
+                                           "Address//not-an-address//Broken" & vbLf & "Berg//anne berg@example.com//Anne" & vbLf & "Persen//per@example.net//Per")
                    Dim order As String = Nothing
                    Ui.Answer(Of ImportFile)(Function(d)
                                                 d.TextBox1.Text = path
@@ -92,7 +92,7 @@ Public Class ImportTests
                    Dim log = Ui.LoadingLog(AddressOf f.Button4.PerformClick)
                    File.Delete(path)
                    Assert.Equal("Lastname,Email,Firstname", order)
-                   Assert.Contains("3 recipients added of 4 read.", log)
+                   Assert.Contains("3 recipients added of 5 read.", log)
                    Assert.Equal("Ola Nordmann ola@example.com|Kari Hansen kari@example.org|Per Persen per@example.net", People())
                    Assert.Equal(3, f.DataGridView1.Rows.Count)
                    Assert.Equal("3", f.Label11.Text)
@@ -141,9 +141,12 @@ Public Class ImportTests
                    Dim log = Ui.LoadingLog(AddressOf f.Button6.PerformClick)
                    Assert.Equal(Refusals, Ui.Messages)
                    Assert.Equal("Firstname,Lastname,Email / SELECT email FROM recipients WHERE active = 1", offered)
-                   Assert.Contains("3 recipients added of 4 read.", log)
+                   Assert.Contains("3 recipients added of 5 read.", log)
                    Assert.Equal("  alice@example.com|  bob@example.com|  carol@example.org", People())
                    Assert.Equal("3", f.Label11.Text)
+                   ' The import's connection is closed: only the one counting is left.
+                   Threading.Thread.Sleep(300)
+                   Assert.Equal(1L, MySqlSessions())
 
                    log = Ui.LoadingLog(Sub() RunModule(f, Sub()
                                                        DoMySQL.DBSettingsGo = Settings("127.0.0.1", "smartmailer", "wrong", "recipients")
@@ -152,8 +155,25 @@ Public Class ImportTests
                    Assert.Contains("The import failed.", log)
                    Assert.Contains("Error code: 002", log)
                    Assert.Equal(3, SmartNewsletter.MyProfile.Recivers.Count)
+
+                   ' A query that fails after its first row keeps the recipients as they were.
+                   log = Ui.LoadingLog(Sub() RunModule(f, Sub()
+                                                       DoMySQL.DBSettingsGo = Settings("127.0.0.1", "smartmailer", "smartmailer", "recipients")
+                                                       DoMySQL.DBSettingsGo.ExtraSQL = "WHERE (SELECT r.email FROM recipients r WHERE r.email <= recipients.email) IS NOT NULL"
+                                                       DoMySQL.Main()
+                                                   End Sub))
+                   Assert.Contains("The import failed.", log)
+                   Assert.Equal("  alice@example.com|  bob@example.com|  carol@example.org", People())
                End Sub)
     End Sub
+
+    ''' <summary>The server's open sessions of the user smartmailer, this one included.</summary>
+    Private Shared Function MySqlSessions() As Long
+        Using c As New MySql.Data.MySqlClient.MySqlConnection("server=127.0.0.1;user id=smartmailer;password=smartmailer;pooling=false")
+            c.Open()
+            Return CLng(New MySql.Data.MySqlClient.MySqlCommand("SELECT COUNT(*) FROM information_schema.PROCESSLIST WHERE USER = 'smartmailer'", c).ExecuteScalar())
+        End Using
+    End Function
 
     <Fact>
     Public Sub MsSqlImportMapsColumnsAndTakesActiveValidRows()

@@ -14,16 +14,17 @@ USE smartmailer;
 
 DROP TABLE IF EXISTS recipients;
 CREATE TABLE recipients (
-    email VARCHAR(255) NOT NULL,
+    email VARCHAR(255) NULL,
     firstname VARCHAR(100) NULL,
     lastname VARCHAR(100) NULL,
     active TINYINT(1) NOT NULL DEFAULT 1
 );
 
--- 'not-an-address' is refused by the import's address check; Eve is inactive, so an
--- extra SQL of "WHERE active = 1" leaves her out.
+-- 'not-an-address' and the row with no e-mail are refused by the import; Eve is inactive,
+-- so an extra SQL of "WHERE active = 1" leaves her out.
 INSERT INTO recipients (email, firstname, lastname, active) VALUES
     ('alice@example.com', 'Alice', 'Andersen', 1),
+    (NULL, 'Nils', 'Nilsen', 1),
     ('bob@example.com', 'Bob', 'Berg', 1),
     ('carol@example.org', 'Carol', 'Christensen', 1),
     ('not-an-address', 'Dave', 'Dahl', 1),
