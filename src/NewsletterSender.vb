@@ -141,7 +141,7 @@ Module NewsletterSender
                     AttachmentResult = True
                     AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - Inline attachments prepared" & vbcrlf)
                 End If
-            Else
+            ElseIf Not MyErrorLoadingFile Then
 
                 MyErrorLoadingFile = True
                 MyErrorMsg = "Error loading attachments."
@@ -162,7 +162,7 @@ Module NewsletterSender
                     AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - Body prepared" & vbcrlf)
                 End If
 
-            Else
+            ElseIf Not MyErrorLoadingFile Then
 
 
                 MyErrorLoadingFile = True
@@ -185,7 +185,7 @@ Module NewsletterSender
                 End If
 
 
-            Else
+            ElseIf Not MyErrorLoadingFile Then
                 MyErrorLoadingFile = True
                 MyErrorMsg = "Error encoding body."
                 AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - Error encoding body" & vbcrlf)
@@ -251,6 +251,7 @@ Module NewsletterSender
 
                                         ' Leaving the For skips every remaining recipient, but the
                                         ' summary lines after the loop are still logged.
+                                        MySMTPSettings.CloseForcedly()
                                         Exit For
                                     End If
 
@@ -404,7 +405,7 @@ Module NewsletterSender
             AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - Time used: " & ltid & _Human & vbcrlf)
 
             AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - End log" & vbcrlf)
-            Else
+            ElseIf Not MyErrorLoadingFile Then
                 MyErrorLoadingFile = True
                 MyErrorMsg = "Error encoding header."
                 AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - Error encoding header" & vbcrlf)
@@ -560,7 +561,9 @@ Module NewsletterSender
                         Next
 
 
-                        If Legal Then
+                        ' An img without a double-quoted src gives no reference, and an empty slot
+                        ' would end the scans.
+                        If Legal And Len(mystr) > 0 Then
                             nr += 1
                             RefToImages(nr) = mystr
                         End If
@@ -631,17 +634,19 @@ Module NewsletterSender
                         If MyFileExt = "jpg" Or MyFileExt = "jpeg" Or MyFileExt = "gif" Or MyFileExt = "png" Then
 
 
+                            Dim webResponse As Net.HttpWebResponse = Nothing
+                            Dim MyFs As FileStream = Nothing
                             Try
                                 Dim webRequest As Net.HttpWebRequest = CType(Net.HttpWebRequest.Create(RefToImages(i)), Net.HttpWebRequest)
-                                Dim webResponse As Net.HttpWebResponse = CType(webRequest.GetResponse(), Net.HttpWebResponse)
+                                webResponse = CType(webRequest.GetResponse(), Net.HttpWebResponse)
                                 Dim webStream As IO.Stream = webResponse.GetResponseStream()
                                 Dim area(100000) As Byte
                                 Dim read As Integer
                                 Dim pp As Integer = area.Length()
                                 Dim pos As Integer = 0
 
-                                ' Reads until the stream ends or the 100001-byte buffer is full.
-                                ' pos ends as the number of bytes held.
+                                ' Reads until the stream ends; a full buffer is doubled. pos ends
+                                ' as the number of bytes held.
                                 While pp > 0
                                     read = webStream.Read(area, pos, pp)
                                     If read = 0 Then
@@ -649,6 +654,10 @@ Module NewsletterSender
                                     End If
                                     pos += read
                                     pp -= read
+                                    If pp = 0 Then
+                                        ReDim Preserve area(2 * area.Length - 1)
+                                        pp = area.Length - pos
+                                    End If
                                 End While
                                 If Not Directory.Exists(Application.StartupPath & "\temp") Then
                                     Directory.CreateDirectory(Application.StartupPath & "\temp")
@@ -666,7 +675,7 @@ Module NewsletterSender
                                     End Try
                                 End If
 
-                                Dim MyFs As New FileStream(Application.StartupPath & "\temp\" & MyFileName, FileMode.OpenOrCreate, FileAccess.Write)
+                                MyFs = New FileStream(Application.StartupPath & "\temp\" & MyFileName, FileMode.OpenOrCreate, FileAccess.Write)
                                 MyFs.Write(area, 0, pos)
 
                                 webStream.Close()
@@ -681,7 +690,9 @@ Module NewsletterSender
                                 MyAttachmentCollection.Add(myMailattachment)
 
                             Catch ex As Exception
-
+                                ' Closing the response closes its stream too.
+                                If webResponse IsNot Nothing Then webResponse.Close()
+                                If MyFs IsNot Nothing Then MyFs.Close()
                             End Try
 
                         End If

@@ -65,7 +65,7 @@ Module SMTPService
     ''' as not cancelled and with no error, and WorkComplete reports the test as complete.
     ''' </summary>
     Public Sub OnWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
-
+        Dim Socket As TcpClient = Nothing
         Try
 
             Dim myStream As NetworkStream, TestStr As String = "bæver"
@@ -73,7 +73,7 @@ Module SMTPService
             OutputData &= Date.Now.ToShortTimeString & " " & SmartNewsletter.myManager.GetString("SmtpTestTimeout") & vbNewLine
             ' The constructor connects synchronously. If the host cannot be reached, control goes
             ' straight to the Catch block.
-            Dim Socket As New TcpClient(SmartNewsletter.MyProfile.SMTP.ServerAddress, SmartNewsletter.MyProfile.SMTP.ServerPort)
+            Socket = New TcpClient(SmartNewsletter.MyProfile.SMTP.ServerAddress, SmartNewsletter.MyProfile.SMTP.ServerPort)
             OutputData &= Date.Now.ToShortTimeString & " " & SmartNewsletter.myManager.GetString("SmtpTestConnect") & vbNewLine
             worker.ReportProgress(10)
             Threading.Thread.Sleep(100)
@@ -189,6 +189,9 @@ Module SMTPService
         Catch ex As Exception
             OutputData &= Date.Now.ToShortTimeString & " " & SmartNewsletter.myManager.GetString("SmtpTestFailed") & vbNewLine
             OutputData &= Date.Now.ToShortTimeString & " (" & ex.Message & ")" & vbNewLine
+        Finally
+            ' Also closes the connection after a cancel or a failed read or write.
+            If Socket IsNot Nothing Then Socket.Close()
         End Try
 
     End Sub

@@ -73,6 +73,14 @@ Public Class SendTests
         Return m.Headers("X-RcptTo").Split(","c).Select(Function(a) a.Trim()).ToArray()
     End Function
 
+    ''' <summary>A port on 127.0.0.1 that nothing listens on.</summary>
+    Private Shared Function FreePort() As Integer
+        Dim l = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        FreePort = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+    End Function
+
     Private Shared Function Text(ByVal key As String) As String
         Return SmartNewsletter.myManager.GetString(key)
     End Function
@@ -125,11 +133,7 @@ Public Class SendTests
         Ui.Run(Sub()
                    Dim f = Ready("x", 0)
                    Panel(f, 2)
-                   Dim closed = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-                   closed.Start()
-                   Dim port = CType(closed.LocalEndpoint, Net.IPEndPoint).Port
-                   closed.Stop()
-                   For Each p In {"2525", port.ToString()}
+                   For Each p In {"2525", FreePort().ToString()}
                        f.TextBox9.Text = p
                        Dim output As String = Nothing
                        Ui.Answer(Of SmtpTest)(Function(d)
@@ -223,7 +227,19 @@ Public Class SendTests
                    File.WriteAllBytes(pic, {137, 80, 78, 71, 13, 10, 26, 10})
                    Dim att = Path.Combine(dir, "att.txt")
                    File.WriteAllText(att, "a")
-                   Dim f = Ready("<p>Look <img src=""" & pic & """></p>", 150)
+                   ' A photo on the web over 100 KB, after an image whose src has no quotes.
+                   Dim photo(149999) As Byte
+                   Call New Random(7).NextBytes(photo)
+                   Dim web = New Net.HttpListener()
+                   Dim url = "http://127.0.0.1:" & FreePort() & "/"
+                   web.Prefixes.Add(url)
+                   web.Start()
+                   web.BeginGetContext(Sub(r)
+                                           Dim c = web.EndGetContext(r)
+                                           c.Response.OutputStream.Write(photo, 0, photo.Length)
+                                           c.Response.Close()
+                                       End Sub, Nothing)
+                   Dim f = Ready("<p><img src=logo.png> Look <img src=""" & pic & """> <img src=""" & url & "photo.jpg""></p>", 150)
                    f.CheckBox3.Checked = True
                    f.CheckBox4.Checked = True
                    SmartNewsletter.MyProfile.Vedlegg.Add(New Vedlegg(att, "att.txt"))
@@ -240,6 +256,11 @@ Public Class SendTests
                    Assert.Equal("att.txt", one.Attachments.Single().ContentDisposition.FileName)
                    Dim img = one.BodyParts.OfType(Of MimeKit.MimePart)().Single(Function(b) b.ContentType.MimeType = "image/png")
                    Assert.Contains("<img src=""cid:" & img.ContentId & """>", one.HtmlBody)
+                   Dim jpg = one.BodyParts.OfType(Of MimeKit.MimePart)().Single(Function(b) b.ContentType.MimeType = "image/jpeg")
+                   Dim got2 As New MemoryStream()
+                   jpg.Content.DecodeTo(got2)
+                   Assert.Equal(photo, got2.ToArray())
+                   web.Stop()
                End Sub)
     End Sub
 
@@ -268,6 +289,13 @@ Public Class SendTests
                    Dim result = Send(f.Button12)
                    Assert.Contains(Text("SendMsg5") & vbCrLf & "Error authing to smtp server.", result)
                    Assert.Contains("Error authing with smtp server (5", NewsletterSender.AddLogg.ToString())
+                   Assert.Empty(Received())
+
+                   ' A missing attachment is reported as such, and nothing is sent.
+                   f.CheckBox2.Checked = False
+                   SmartNewsletter.MyProfile.Vedlegg.Add(New Vedlegg(Path.Combine(Path.GetTempPath(), "t3send-missing.txt"), "missing.txt"))
+                   result = Send(f.Button12)
+                   Assert.EndsWith(Text("SendMsg5") & vbCrLf & "Error loading attachments." & vbCrLf, result)
                    Assert.Empty(Received())
                End Sub)
     End Sub
