@@ -119,7 +119,8 @@ Module SaveFile
             tempstring = tempstring & "</profile>" & vbCrLf
             sw.Write(tempstring)
             sw.Close()
-            ZipUtils.FastZip(TempFilePath, SmartNewsletter.FilePAth)
+            ' A cancelled save leaves the profile file as it was.
+            If Not e.Cancel Then ZipUtils.FastZip(TempFilePath, SmartNewsletter.FilePAth)
             Try
                 File.Delete(TempFilePath)
             Catch Exp As Exception

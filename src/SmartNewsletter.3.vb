@@ -140,6 +140,7 @@ Partial Public Class SmartNewsletter
                     .FromEmail = MyProfile.FromEmail
                     .FromName = MyProfile.FromName
                     .IsHTML = MyProfile.IsHTML
+                    .LowLatencyNetwork = MyProfile.LowLatencyNetwork
                     .Priority = MyProfile.Priority
                     .ProfileName = MyProfile.ProfileName
                     .SMTP = MyProfile.SMTP

@@ -140,6 +140,7 @@ Partial Public Class SmartNewsletter
         Catch ex As Exception
             MsgBox("Error loading language file." & vbNewLine & "Click OK to exit.")
             Application.Exit()
+            Exit Sub
         End Try
         LoadText()
     End Sub

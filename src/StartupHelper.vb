@@ -12,7 +12,8 @@ Module StartupHelper
     Public Sub WriteLanguage(ByVal Language As String)
         Try
             Dim objNewKey As RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE", True)
-            objNewKey.CreateSubKey("SmartNewsletter")
+            objNewKey.CreateSubKey("SmartNewsletter").Close()
+            objNewKey.Close()
             objNewKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\SmartNewsletter", True)
             objNewKey.SetValue("Language", Language, RegistryValueKind.String)
             objNewKey.Close()

@@ -10,7 +10,7 @@ Module ZipUtils
         fz = New FastZip
         myArray = Split(OutOutFile, "\")
         Dim fname As String = myArray(UBound(myArray))
-        Dim sspath As String = Replace(OutOutFile, fname, "")
+        Dim sspath As String = Strings.Left(OutOutFile, Len(OutOutFile) - Len(fname))
         fz.ExtractZip(SourceFile, sspath, System.Text.RegularExpressions.Regex.Escape(fname))
     End Sub
 
@@ -20,7 +20,7 @@ Module ZipUtils
         fz = New FastZip
         myArray = Split(SourceFile, "\")
         Dim fname As String = myArray(UBound(myArray))
-        Dim sspath As String = Replace(SourceFile, fname, "")
+        Dim sspath As String = Strings.Left(SourceFile, Len(SourceFile) - Len(fname))
         fz.CreateZip(OutputFile, sspath, False, System.Text.RegularExpressions.Regex.Escape(fname))
     End Sub
 End Module

@@ -76,6 +76,23 @@ Public Class ProfileTests
                    Assert.Equal(0, SmartNewsletter.MyProfile.Recivers.Count + SmartNewsletter.MyProfile.Vedlegg.Count + f.ListBox1.Items.Count + f.DataGridView1.Rows.Count)
                    Assert.Contains("The profile was opened.", RunLoading(f.OpenProfileToolStripMenuItem, pro))
                    Assert.Equal(before, State(f))
+
+                   ' A save cancelled while it writes the recipients leaves the saved profile as it was.
+                   For i = 1 To 30000
+                       SmartNewsletter.MyProfile.Recivers.Add(New Person("r" & i & "@example.org"))
+                   Next
+                   Dim cancelled = False
+                   Ui.AnswerFileDialog(pro)
+                   ' The first Cancel stops the save; once the save has ended, the second closes the dialog.
+                   Ui.Answer(Of Loading)(Function(l)
+                                             If cancelled AndAlso SmartNewsletter.FilePAth <> "" Then Return False
+                                             l.Cancel_Button.PerformClick()
+                                             cancelled = Not cancelled
+                                             Return Not cancelled
+                                         End Function)
+                   f.SaveProfileToolStripMenuItem.PerformClick()
+                   Assert.Contains("The profile was opened.", RunLoading(f.OpenProfileToolStripMenuItem, pro))
+                   Assert.Equal(before, State(f))
                    Directory.Delete(dir, True)
                End Sub)
     End Sub
