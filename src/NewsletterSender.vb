@@ -562,7 +562,7 @@ Module NewsletterSender
 
 
                         ' An img without a double-quoted src gives no reference, and an empty slot
-                        ' would end the scans.
+                        ' would end the scans; the same holds for an empty background below.
                         If Legal And Len(mystr) > 0 Then
                             nr += 1
                             RefToImages(nr) = mystr
@@ -598,7 +598,7 @@ Module NewsletterSender
                             End If
                         Next
 
-                        If Legal Then
+                        If Legal And Len(mystr) > 0 Then
                             nr += 1
                             RefToImages(nr) = mystr
                         End If

@@ -225,9 +225,12 @@ Public Class SendTests
                    Directory.CreateDirectory(dir)
                    Dim pic = Path.Combine(dir, "pic.png")
                    File.WriteAllBytes(pic, {137, 80, 78, 71, 13, 10, 26, 10})
+                   Dim bg = Path.Combine(dir, "bg.gif")
+                   File.WriteAllBytes(bg, {71, 73, 70, 56, 57, 97})
                    Dim att = Path.Combine(dir, "att.txt")
                    File.WriteAllText(att, "a")
-                   ' A photo on the web over 100 KB, after an image whose src has no quotes.
+                   ' A photo on the web over 100 KB, after an image whose src has no quotes; a
+                   ' background after an empty one.
                    Dim photo(149999) As Byte
                    Call New Random(7).NextBytes(photo)
                    Dim web = New Net.HttpListener()
@@ -239,7 +242,7 @@ Public Class SendTests
                                            c.Response.OutputStream.Write(photo, 0, photo.Length)
                                            c.Response.Close()
                                        End Sub, Nothing)
-                   Dim f = Ready("<p><img src=logo.png> Look <img src=""" & pic & """> <img src=""" & url & "photo.jpg""></p>", 150)
+                   Dim f = Ready("<p><img src=logo.png> Look <img src=""" & pic & """> <img src=""" & url & "photo.jpg""></p><table><tr><td background="""">a</td><td background=""" & bg & """>b</td></tr></table>", 150)
                    f.CheckBox3.Checked = True
                    f.CheckBox4.Checked = True
                    SmartNewsletter.MyProfile.Vedlegg.Add(New Vedlegg(att, "att.txt"))
@@ -260,6 +263,7 @@ Public Class SendTests
                    Dim got2 As New MemoryStream()
                    jpg.Content.DecodeTo(got2)
                    Assert.Equal(photo, got2.ToArray())
+                   Assert.Contains("background=""cid:" & one.BodyParts.Single(Function(b) b.ContentType.MimeType = "image/gif").ContentId & """", one.HtmlBody)
                    web.Stop()
                End Sub)
     End Sub
