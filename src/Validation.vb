@@ -8,7 +8,8 @@ Module Validation
         Dim myRegExp As String
         Dim myValidator As System.Text.RegularExpressions.Regex
 
-        myRegExp = "^\w+([-+.']\w+)*@\w+([-.]\w+)*\.\w+([-.]\w+)*$"
+        ' The whole text must be the address; blanks around it, as a padded column gives, pass.
+        myRegExp = "^\s*\w+([-+.']\w+)*@\w+([-.]\w+)*\.\w+([-.]\w+)*\s*$"
 
         myValidator = New System.Text.RegularExpressions.Regex(myRegExp)
 

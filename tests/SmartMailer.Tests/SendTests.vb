@@ -264,7 +264,7 @@ Public Class SendTests
                    jpg.Content.DecodeTo(got2)
                    Assert.Equal(photo, got2.ToArray())
                    Assert.Contains("background=""cid:" & one.BodyParts.Single(Function(b) b.ContentType.MimeType = "image/gif").ContentId & """", one.HtmlBody)
-                   web.Stop()
+                   web.Close()
                End Sub)
     End Sub
 
