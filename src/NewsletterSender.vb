@@ -196,9 +196,9 @@ Module NewsletterSender
                 Exit Sub
             End If
 
-            ' ActualBulkSee counts every recipient processed so far. It drives the last-batch test
+            ' ProcessedCount counts every recipient processed so far. It drives the last-batch test
             ' and the progress percentage.
-            Dim ActualBulkSee As Integer = 0
+            Dim ProcessedCount As Integer = 0
             Dim totalMails As Integer = 0
 
             If AttachmentResult Then
@@ -207,15 +207,15 @@ Module NewsletterSender
                 Dim Person As New Person
                 TotalMail = MyMailSettings.Recivers.Count
 
-                ' TotalReciverCot counts recipients in the current Bcc batch. TotalTopCoung is 1
+                ' BatchCount counts recipients in the current Bcc batch. SessionCount is 1
                 ' only for the first recipient after a fresh start, which triggers a new
                 ' connection.
-                Dim TotalReciverCot As Integer = 0
-                Dim TotalTopCoung As Integer = 0
+                Dim BatchCount As Integer = 0
+                Dim SessionCount As Integer = 0
                 For Each Person In MyMailSettings.Recivers
-                    TotalTopCoung += 1
-                    TotalReciverCot += 1
-                    ActualBulkSee += 1
+                    SessionCount += 1
+                    BatchCount += 1
+                    ProcessedCount += 1
 
                     ' Cancelling mid-run closes the session. Any recipients already queued in a
                     ' partly built Bcc batch are not sent.
@@ -231,8 +231,8 @@ Module NewsletterSender
                     End If
 
                     ' This reconnect also runs after any failed send, because the Catch blocks
-                    ' below reset TotalTopCoung to 0 and the session is closed.
-                    If TotalTopCoung = 1 Then
+                    ' below reset SessionCount to 0 and the session is closed.
+                    If SessionCount = 1 Then
 
 
                         Try
@@ -280,7 +280,7 @@ Module NewsletterSender
                         CurrentMail = Person.Email
                         ' For the first recipient of each batch, To is set to the sender, so the
                         ' real recipients appear only in Bcc.
-                        If TotalReciverCot = 1 Then
+                        If BatchCount = 1 Then
                             MyMail.To = MyMail.From
                         End If
                         If Len(Person.Firstname & Person.Lastname) > 0 Then
@@ -298,7 +298,7 @@ Module NewsletterSender
 
                         ' A batch is flushed at 10 addresses or at the last recipient. For
                         ' example, 25 recipients go out as 10, 10 and 5.
-                        If TotalReciverCot = 10 Or ActualBulkSee = TotalMail Then
+                        If BatchCount = 10 Or ProcessedCount = TotalMail Then
 
                             If Len(MyMail.Bcc) > 0 Then
                                 ' This removes the trailing "; " left by the last address
@@ -318,7 +318,7 @@ Module NewsletterSender
                                 End If
 
                             Catch ex As Exception
-                                TotalTopCoung = 0
+                                SessionCount = 0
                                 TotalFailed += totalMails
                                 If MyMailSettings.ExtendedLogfile Then
                                     AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - MailTo: " & MyMail.To & ";" & MyMail.Bcc & " (FAILED)" & vbcrlf)
@@ -330,7 +330,7 @@ Module NewsletterSender
                             ' so a failed batch is not retried.
                             MyMail.Bcc = ""
                             totalMails = 0
-                            TotalReciverCot = 0
+                            BatchCount = 0
                         End If
                     End If
 
@@ -353,7 +353,7 @@ Module NewsletterSender
                             End If
 
                         Catch ex As Exception
-                            TotalTopCoung = 0
+                            SessionCount = 0
                             TotalFailed += 1
                             If MyMailSettings.ExtendedLogfile Then
                                 AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - MailTo: " & Person.Email & " (FAILED)" & vbcrlf)
@@ -365,9 +365,9 @@ Module NewsletterSender
                     End If
 
                     ' The session is closed after a failure or after the last recipient. A failure
-                    ' also leaves TotalTopCoung at 0, so the next recipient reconnects.
-                    If TotalTopCoung = 0 Or ActualBulkSee = TotalMail Then
-                        TotalTopCoung = 0
+                    ' also leaves SessionCount at 0, so the next recipient reconnects.
+                    If SessionCount = 0 Or ProcessedCount = TotalMail Then
+                        SessionCount = 0
                         Try
                             MySMTPSettings.Quit()
                             MySMTPSettings.CloseForcedly()
@@ -377,7 +377,7 @@ Module NewsletterSender
 
                     ' TotalMail is at least 1 inside this loop. For example, 3 of 7 done gives
                     ' Round(42.86) = 43.
-                    Myworker.ReportProgress(Math.Round(ActualBulkSee / TotalMail * 100, 0))
+                    Myworker.ReportProgress(Math.Round(ProcessedCount / TotalMail * 100, 0))
 
                 Next
                 AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - Sending complete" & vbcrlf)
@@ -388,21 +388,21 @@ Module NewsletterSender
             Dim diff As TimeSpan = EndTime.Subtract(StartTime)
             ' The duration is shown in seconds up to 120 s, then in minutes up to 60 min, then in
             ' hours. For example, 200 s becomes "3m". A value that rounds to 0 is shown as 1.
-            Dim _Human As String = "s"
-            Dim ltid As String = diff.TotalSeconds.ToString("0")
-            If Int(ltid) > 120 then
-                ltid = diff.TotalMinutes.ToString("0")
-                _Human = "m"
-                If Int(ltid) > 60 Then
-                    ltid = diff.TotalHours.ToString("0")
-                    _Human = "h"
+            Dim TimeUnit As String = "s"
+            Dim TimeUsed As String = diff.TotalSeconds.ToString("0")
+            If Int(TimeUsed) > 120 then
+                TimeUsed = diff.TotalMinutes.ToString("0")
+                TimeUnit = "m"
+                If Int(TimeUsed) > 60 Then
+                    TimeUsed = diff.TotalHours.ToString("0")
+                    TimeUnit = "h"
                 End If
             End If
-            If Int(ltid) = 0 Then
-                ltid = "1"
+            If Int(TimeUsed) = 0 Then
+                TimeUsed = "1"
             End If
             
-            AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - Time used: " & ltid & _Human & vbcrlf)
+            AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - Time used: " & TimeUsed & TimeUnit & vbcrlf)
 
             AddLogg.Append(Date.Now.ToString("HH:mm:ss") & " - End log" & vbcrlf)
             ElseIf Not MyErrorLoadingFile Then
@@ -448,8 +448,7 @@ Module NewsletterSender
             If SendingScreen.CheckBox1.Checked Then
                 Dim LogForm As New ViewLogg
                 LogForm.RichTextBox1.Text = AddLogg.ToString
-                Dim result As DialogResult = New DialogResult
-                result = LogForm.ShowDialog()
+                Dim result As DialogResult = LogForm.ShowDialog()
             End If
         Catch ex As Exception
 
@@ -642,21 +641,21 @@ Module NewsletterSender
                                 Dim webStream As IO.Stream = webResponse.GetResponseStream()
                                 Dim area(100000) As Byte
                                 Dim read As Integer
-                                Dim pp As Integer = area.Length()
+                                Dim SpaceLeft As Integer = area.Length()
                                 Dim pos As Integer = 0
 
                                 ' Reads until the stream ends; a full buffer is doubled. pos ends
                                 ' as the number of bytes held.
-                                While pp > 0
-                                    read = webStream.Read(area, pos, pp)
+                                While SpaceLeft > 0
+                                    read = webStream.Read(area, pos, SpaceLeft)
                                     If read = 0 Then
                                         Exit While
                                     End If
                                     pos += read
-                                    pp -= read
-                                    If pp = 0 Then
+                                    SpaceLeft -= read
+                                    If SpaceLeft = 0 Then
                                         ReDim Preserve area(2 * area.Length - 1)
-                                        pp = area.Length - pos
+                                        SpaceLeft = area.Length - pos
                                     End If
                                 End While
                                 If Not Directory.Exists(Application.StartupPath & "\temp") Then
@@ -734,7 +733,7 @@ Module NewsletterSender
                     Dim arr() As String = BodyText.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.None)
                     For i As Integer = 0 To UBound(arr) - 1
                         If (Len(arr(i)) > 900) Then
-                            Dim currentLine As Object = arr(i)
+                            Dim currentLine As String = arr(i)
                             ' For a 2000-character line, part = 1. The chunks written are 0 to 899
                             ' and 900 to 1799, then the remainder from 1800 holds 200 characters.
                             Dim part As Integer = Len(currentLine) \ 900 - 1

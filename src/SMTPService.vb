@@ -93,7 +93,7 @@ Module SMTPService
                 ' VB array bounds are upper indexes, so this buffer holds ReceiveBufferSize + 1
                 ' bytes. Any bytes that Read does not fill stay zero.
                 Dim buffer(Socket.ReceiveBufferSize) As Byte
-                myStream.Read(buffer, 0, CInt(Socket.ReceiveBufferSize))
+                myStream.Read(buffer, 0, Socket.ReceiveBufferSize)
                 If worker.CancellationPending Then
                     e.Cancel = True
                     Exit Sub
@@ -136,7 +136,7 @@ Module SMTPService
                 Threading.Thread.Sleep(100)
                 worker.ReportProgress(40)
                 Dim buffer2(Socket.ReceiveBufferSize) As Byte
-                myStream.Read(buffer2, 0, CInt(Socket.ReceiveBufferSize))
+                myStream.Read(buffer2, 0, Socket.ReceiveBufferSize)
                 Threading.Thread.Sleep(100)
                 If worker.CancellationPending Then
                     e.Cancel = True
@@ -156,7 +156,7 @@ Module SMTPService
                 End If
                 worker.ReportProgress(80)
                 Dim buffer3(Socket.ReceiveBufferSize) As Byte
-                myStream.Read(buffer3, 0, CInt(Socket.ReceiveBufferSize))
+                myStream.Read(buffer3, 0, Socket.ReceiveBufferSize)
                 Threading.Thread.Sleep(100)
                 If worker.CancellationPending Then
                     e.Cancel = True
