@@ -16,7 +16,7 @@ Public Class DBSettings
     ''' <summary>
     ''' Unset means MSSQL, the first enum value (0).
     ''' </summary>
-    Private strDBType As DatabaseType
+    Private eDBType As DatabaseType
 
     Enum DatabaseType
         MSSQL
@@ -115,10 +115,10 @@ Public Class DBSettings
     ''' </summary>
     Property DBType() As DatabaseType
         Get
-            Return strDBType
+            Return eDBType
         End Get
         Set(ByVal Value As DatabaseType)
-            strDBType = Value
+            eDBType = Value
         End Set
     End Property
 

@@ -63,7 +63,7 @@ Module DoImportFile
 
                     ' Unqualified ReplaceToText in this module calls this module's own version,
                     ' not SMTPService's. It strips stray CR and LF characters left by the split.
-                    Dim an() As String = Split(RecList(i), Settings.FieldSepeartor)
+                    Dim an() As String = Split(RecList(i), Settings.FieldSeperator)
 
                     Dim FieldNo As Integer = 0
 

@@ -10,18 +10,18 @@ Public Class ImportFile
             If TextBox1.Text.Length > 0 Then
                 If File.Exists(TextBox1.Text) Then
                     If ListBox1.Items.Count > 0 Then
-                        Dim tmpCol As Boolean = False
+                        Dim EmailListed As Boolean = False
 
                         For i As Integer = 0 To ListBox1.Items.Count - 1
                             ' Delete can remove any entry, but the import only goes ahead while
                             ' the DataCol3 entry from the load step is still in the list.
                             If ListBox1.Items(i) = SmartNewsletter.myManager.GetString("DataCol3") Then
-                                tmpCol = True
+                                EmailListed = True
                                 Exit For
                             End If
                         Next i
 
-                        If tmpCol = True Then
+                        If EmailListed = True Then
                             If Len(ComboBox1.Text) > 0 Then
                                 If Len(ComboBox2.Text) > 0 Then
                                     CorrectData = True
@@ -64,7 +64,7 @@ Public Class ImportFile
                 Dim aSettings As New SmartMailer.ImportFileSettings
                 With aSettings
                     .FilePath = TextBox1.Text
-                    .FieldSepeartor = ComboBox1.Text
+                    .FieldSeperator = ComboBox1.Text
                     .LineSeperator = ComboBox2.Text
                     .Field1 = Col1
                     .Field2 = Col2
@@ -74,9 +74,9 @@ Public Class ImportFile
                 ' Substring replacement on the combo text, so Newline becomes CR+LF and Whitespace
                 ' a single space. A typed separator that merely contains one of these words, such
                 ' as "xTab", is changed too.
-                aSettings.FieldSepeartor = Replace(aSettings.FieldSepeartor, "Newline", ControlChars.NewLine)
-                aSettings.FieldSepeartor = Replace(aSettings.FieldSepeartor, "Whitespace", " ")
-                aSettings.FieldSepeartor = Replace(aSettings.FieldSepeartor, "Tab", ControlChars.Tab)
+                aSettings.FieldSeperator = Replace(aSettings.FieldSeperator, "Newline", ControlChars.NewLine)
+                aSettings.FieldSeperator = Replace(aSettings.FieldSeperator, "Whitespace", " ")
+                aSettings.FieldSeperator = Replace(aSettings.FieldSeperator, "Tab", ControlChars.Tab)
 
                 aSettings.LineSeperator = Replace(aSettings.LineSeperator, "Newline", ControlChars.NewLine)
                 aSettings.LineSeperator = Replace(aSettings.LineSeperator, "Whitespace", " ")

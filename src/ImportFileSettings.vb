@@ -47,11 +47,7 @@ Public Class ImportFileSettings
         End Set
     End Property
 
-    ''' <summary>
-    ''' The property is spelled FieldSepeartor, unlike its backing field. Callers must use the
-    ''' property's spelling.
-    ''' </summary>
-    Property FieldSepeartor() As String
+    Property FieldSeperator() As String
         Get
             Return strFieldSeperator
         End Get

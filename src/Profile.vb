@@ -18,7 +18,7 @@ Public Class Profile
     Private strFromName As String
     Private strFromEmail As String
     Private bBulk As Boolean
-    Private strPri As EmailPriority
+    Private ePriority As EmailPriority
     ''' <summary>
     ''' With False the HTML editor stays enabled unless the profile says otherwise.
     ''' </summary>
@@ -59,10 +59,10 @@ Public Class Profile
     End Property
     Property Priority() As EmailPriority
         Get
-            Return strPri
+            Return ePriority
         End Get
         Set(ByVal Value As EmailPriority)
-            strPri = Value
+            ePriority = Value
         End Set
     End Property
     Property DisableHTMLEditor() As Boolean
@@ -172,6 +172,6 @@ Public Class Profile
     ''' Normal is the default priority, as the field alone would default to Low.
     ''' </summary>
     Public Sub New()
-        strPri = EmailPriority.Normal
+        ePriority = EmailPriority.Normal
     End Sub
 End Class
