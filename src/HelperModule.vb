@@ -59,7 +59,7 @@ Module HelperModule
             Dim settings As XML.XmlNodeList
             Dim setting As XML.XmlNode
             Dim smtpserver As XML.XmlNodeList
-            Dim exitusers As XML.XmlNodeList
+            Dim users As XML.XmlNodeList
             Dim attachments As XML.XmlNodeList
             Dim smtpnode As XML.XmlNode
             Dim resiver As XML.XmlNode
@@ -108,7 +108,7 @@ Module HelperModule
                     Dim Body = setting.ChildNodes.Item(11).InnerText
                     SmartNewsletter.MyProfile.Body = Body
                     smtpserver = setting.ChildNodes.Item(12).ChildNodes
-                    exitusers = setting.ChildNodes.Item(13).ChildNodes
+                    users = setting.ChildNodes.Item(13).ChildNodes
                     attachments = setting.ChildNodes.Item(14).ChildNodes
                 Next
             Catch ex As Exception
@@ -138,7 +138,7 @@ Module HelperModule
                 End Try
             Next
             SmartNewsletter.MyProfile.SMTP = mysmtp
-            For Each resiver In exitusers
+            For Each resiver In users
                 Try
                     If worker.CancellationPending Then
                         e.Cancel = True
@@ -182,7 +182,7 @@ Module HelperModule
                 smtpnode = Nothing
                 resiver = Nothing
                 smtpserver = Nothing
-                exitusers = Nothing
+                users = Nothing
                 mysmtp = Nothing
                 xmlDoc = Nothing
                 TempFilePath = Nothing

@@ -18,8 +18,8 @@ Public Class ImportMsSql
             Dim strFirstname As String = ""
             Dim strLastname As String = ""
             Dim strEmail As String = ""
-            Dim intLastnameEnabled As Integer = 0
-            Dim intEmailEnabled As Integer = 0
+            Dim intLastnameSelected As Integer = 0
+            Dim intEmailSelected As Integer = 0
 
             For i As Integer = 0 To (ListBox2.Items.Count - 1)
                 ' Items have the form "column (Type)". Only the last space-separated token is
@@ -34,18 +34,18 @@ Public Class ImportMsSql
                         ' put before it.
                         strFirstname = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol1") & ")", ""))
                     Case "(" & myManager.GetString("DataCol2") & ")"
-                        intLastnameEnabled += 1
+                        intLastnameSelected += 1
                         strLastname = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol2") & ")", ""))
                     Case "(" & myManager.GetString("DataCol3") & ")"
-                        intEmailEnabled += 1
+                        intEmailSelected += 1
                         strEmail = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol3") & ")", ""))
                 End Select
             Next
             ' Exactly one e-mail column is required. First and last name are optional, with at
             ' most one of each. For example, two e-mail entries, or one e-mail and two first
             ' names, are rejected.
-            If intEmailEnabled = 1 Then
-                If intFirstnameSelected <= 1 And intLastnameEnabled <= 1 Then
+            If intEmailSelected = 1 Then
+                If intFirstnameSelected <= 1 And intLastnameSelected <= 1 Then
                     Setupok = True
                 Else
                     MsgBox(myManager.GetString("SqlError2"))
@@ -285,9 +285,9 @@ Public Class ImportMsSql
 
                 selecttype.Items = selectstring
 
-                Dim gg As DialogResult = selecttype.ShowDialog
+                Dim Result As DialogResult = selecttype.ShowDialog
 
-                If gg = Windows.Forms.DialogResult.OK Then
+                If Result = Windows.Forms.DialogResult.OK Then
                     If Len(FeltType) > 0 Then
                         ' This "column (Type)" format is parsed by OK_Button_Click, Button7_Click
                         ' and FindElementInList, so all four places must change together.
@@ -305,9 +305,6 @@ Public Class ImportMsSql
     Private Function FindElementInList(ByVal SearchString As String) As Boolean
         Dim mReturn As Boolean = False
         Try
-            Dim intFirstnameSelected As Integer = 0
-            Dim strFirstname As String = ""
-
             For i As Integer = 0 To (ListBox2.Items.Count - 1)
                 Dim strCheck As String() = Split(ListBox2.Items(i), " ")
                 ' The last token has its parentheses stripped before it is compared with the bare
@@ -354,8 +351,8 @@ Public Class ImportMsSql
         Dim strFirstname As String = ""
         Dim strLastname As String = ""
         Dim strEmail As String = ""
-        Dim intLastnameEnabled As Integer = 0
-        Dim intEmailEnabled As Integer = 0
+        Dim intLastnameSelected As Integer = 0
+        Dim intEmailSelected As Integer = 0
 
         For i As Integer = 0 To (ListBox2.Items.Count - 1)
             Dim strCheck As String() = Split(ListBox2.Items(i), " ")
@@ -364,15 +361,15 @@ Public Class ImportMsSql
                     intFirstnameSelected += 1
                     strFirstname = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol1") & ")", ""))
                 Case "(" & myManager.GetString("DataCol2") & ")"
-                    intLastnameEnabled += 1
+                    intLastnameSelected += 1
                     strLastname = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol2") & ")", ""))
                 Case "(" & myManager.GetString("DataCol3") & ")"
-                    intEmailEnabled += 1
+                    intEmailSelected += 1
                     strEmail = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol3") & ")", ""))
             End Select
         Next
-        If intEmailEnabled = 1 Then
-            If intFirstnameSelected <= 1 And intLastnameEnabled <= 1 Then
+        If intEmailSelected = 1 Then
+            If intFirstnameSelected <= 1 And intLastnameSelected <= 1 Then
                 Setupok = True
             Else
                 MsgBox(myManager.GetString("SqlError2"))
@@ -409,8 +406,8 @@ Public Class ImportMsSql
             Dim openadvanced As New AdvancedSQL
             openadvanced.getSettings = sett
 
-            Dim gg As DialogResult = openadvanced.ShowDialog
-            If gg = Windows.Forms.DialogResult.OK Then
+            Dim Result As DialogResult = openadvanced.ShowDialog
+            If Result = Windows.Forms.DialogResult.OK Then
             End If
         End If
     End Sub

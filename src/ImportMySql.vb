@@ -16,8 +16,8 @@ Public Class ImportMySql
             Dim strFirstname As String = ""
             Dim strLastname As String = ""
             Dim strEmail As String = ""
-            Dim intLastnameEnabled As Integer = 0
-            Dim intEmailEnabled As Integer = 0
+            Dim intLastnameSelected As Integer = 0
+            Dim intEmailSelected As Integer = 0
 
             For i As Integer = 0 To (ListBox2.Items.Count - 1)
                 ' Items have the form "column (Type)"; the last space-separated token is the type.
@@ -27,17 +27,17 @@ Public Class ImportMySql
                         intFirstnameSelected += 1
                         strFirstname = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol1") & ")", ""))
                     Case "(" & myManager.GetString("DataCol2") & ")"
-                        intLastnameEnabled += 1
+                        intLastnameSelected += 1
                         strLastname = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol2") & ")", ""))
                     Case "(" & myManager.GetString("DataCol3") & ")"
-                        intEmailEnabled += 1
+                        intEmailSelected += 1
                         strEmail = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol3") & ")", ""))
                 End Select
             Next
             ' Exactly one e-mail column is required. First and last name are optional, with at
             ' most one of each.
-            If intEmailEnabled = 1 Then
-                If intFirstnameSelected <= 1 And intLastnameEnabled <= 1 Then
+            If intEmailSelected = 1 Then
+                If intFirstnameSelected <= 1 And intLastnameSelected <= 1 Then
                     Setupok = True
                 Else
                     MsgBox(myManager.GetString("SqlError2"))
@@ -270,9 +270,9 @@ Public Class ImportMySql
 
                 selecttype.Items = selectstring
 
-                Dim gg As DialogResult = selecttype.ShowDialog
+                Dim Result As DialogResult = selecttype.ShowDialog
 
-                If gg = Windows.Forms.DialogResult.OK Then
+                If Result = Windows.Forms.DialogResult.OK Then
                     If Len(FeltType) > 0 Then
                         ' This "column (Type)" format is parsed by OK_Button_Click, Button7_Click
                         ' and FindElementInList.
@@ -333,8 +333,8 @@ Public Class ImportMySql
         Dim strFirstname As String = ""
         Dim strLastname As String = ""
         Dim strEmail As String = ""
-        Dim intLastnameEnabled As Integer = 0
-        Dim intEmailEnabled As Integer = 0
+        Dim intLastnameSelected As Integer = 0
+        Dim intEmailSelected As Integer = 0
 
         For i As Integer = 0 To (ListBox2.Items.Count - 1)
             Dim strCheck As String() = Split(ListBox2.Items(i), " ")
@@ -343,15 +343,15 @@ Public Class ImportMySql
                     intFirstnameSelected += 1
                     strFirstname = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol1") & ")", ""))
                 Case "(" & myManager.GetString("DataCol2") & ")"
-                    intLastnameEnabled += 1
+                    intLastnameSelected += 1
                     strLastname = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol2") & ")", ""))
                 Case "(" & myManager.GetString("DataCol3") & ")"
-                    intEmailEnabled += 1
+                    intEmailSelected += 1
                     strEmail = Trim(Replace(ListBox2.Items(i), "(" & myManager.GetString("DataCol3") & ")", ""))
             End Select
         Next
-        If intEmailEnabled = 1 Then
-            If intFirstnameSelected <= 1 And intLastnameEnabled <= 1 Then
+        If intEmailSelected = 1 Then
+            If intFirstnameSelected <= 1 And intLastnameSelected <= 1 Then
                 Setupok = True
             Else
                 MsgBox(myManager.GetString("SqlError2"))
@@ -388,8 +388,8 @@ Public Class ImportMySql
             Dim openadvanced As New AdvancedSQL
             openadvanced.getSettings = sett
 
-            Dim gg As DialogResult = openadvanced.ShowDialog
-            If gg = Windows.Forms.DialogResult.OK Then
+            Dim Result As DialogResult = openadvanced.ShowDialog
+            If Result = Windows.Forms.DialogResult.OK Then
             End If
         End If
     End Sub
