@@ -104,8 +104,8 @@ Partial Public Class SmartNewsletter
         'DO SENDING
         '1.Confirm
         If CheckSending() Then
-            Dim k = MsgBox(myManager.GetString("SendConfirm1"), MsgBoxStyle.OkCancel, myManager.GetString("SendConfirm2"))
-            If k = MsgBoxResult.Ok Then
+            Dim Answer = MsgBox(myManager.GetString("SendConfirm1"), MsgBoxStyle.OkCancel, myManager.GetString("SendConfirm2"))
+            If Answer = MsgBoxResult.Ok Then
                 '=START SENDING=
                 SendingScreen = New Sending()
                 NewsletterSender.MyMailSettings = Nothing
@@ -119,8 +119,8 @@ Partial Public Class SmartNewsletter
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
         'Test send
         If CheckSending() Then
-            Dim k = New EnterEmail
-            Dim res As DialogResult = k.ShowDialog()
+            Dim AddressDialog = New EnterEmail
+            Dim res As DialogResult = AddressDialog.ShowDialog()
             ' Len returns 0 for Nothing, so an address that was never set fails here just like an
             ' empty one.
             If (res = DialogResult.OK And Len(getEmailAddress) > 0) Then
