@@ -52,13 +52,13 @@ Module DoMSSQL
             Dim strSQL As String
             ' The reads below rely on this column order: email at index 0, then first name, then
             ' last name, each only if its field is set.
-            strSQL = "SELECT " & DBSettings.FieldEmail.ToString
+            strSQL = "SELECT " & DBSettings.FieldEmail
 
             If Len(DBSettings.FieldFirstname) > 0 Then
-                strSQL &= ", " & DBSettings.FieldFirstname.ToString
+                strSQL &= ", " & DBSettings.FieldFirstname
             End If
             If Len(DBSettings.FieldLastname) > 0 Then
-                strSQL &= ", " & DBSettings.FieldLastname.ToString
+                strSQL &= ", " & DBSettings.FieldLastname
             End If
 
             ' ExtraSQL follows the table name as written, e.g. "WHERE active = 1" gives "SELECT
